@@ -930,6 +930,11 @@ Friend Class EHVendorDataClass
             End Try
         End Get
     End Property
+    Friend ReadOnly Property Item(enTableID As VDSTableIdentifier) As DataTable
+        Get
+            Return ShadowTable(enTableID)
+        End Get
+    End Property
     Public Function CloneDataTable(dtFrom As DataTable, Optional strFilter As String = "") As DataTable
         Dim dtTo As DataTable
         Dim rows() As DataRow

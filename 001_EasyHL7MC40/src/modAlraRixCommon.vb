@@ -394,6 +394,7 @@ Module modAlraRixCommon
 
     Friend Enum VDSTableIdentifier
         EN_AllVendors = 0
+        EN_VendorsTable = 0
         EN_Segments = 1
         EN_Fields = 2
         EN_DataTypes = 3
