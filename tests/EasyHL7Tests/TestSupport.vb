@@ -17,6 +17,32 @@ Friend Module TestSupport
         Return strPath
     End Function
 
+    Friend Const LICENSE_SERVER_PORT As Integer = 18931
+    Private oLicenseServer As Process = Nothing
+
+    ' Starts the stand-in licence service once, on a copy of its data file, for the rest of the run.
+    Friend Function StartLicenseServer() As String
+        SyncLock GetType(TestSupport)
+            If oLicenseServer Is Nothing Then
+                Dim strDir As String = AppDomain.CurrentDomain.BaseDirectory
+                Do Until Directory.Exists(Path.Combine(strDir, "stubs"))
+                    strDir = Path.GetDirectoryName(strDir.TrimEnd("/"c))
+                Loop
+                Dim strBin As String = Path.Combine(strDir, "stubs/LicenseServer/bin/Debug/net48")
+                Dim strData As String = Path.Combine(NewFolder("licenseserver"), "LicenseServerData.xml")
+                File.Copy(Path.Combine(strBin, "LicenseServerData.xml"), strData)
+                Dim oStart As New ProcessStartInfo("mono", """" & Path.Combine(strBin, "LicenseServer.exe") & """ " & LICENSE_SERVER_PORT & " """ & strData & """")
+                oStart.UseShellExecute = False
+                oStart.RedirectStandardOutput = True
+                oLicenseServer = Process.Start(oStart)
+                oLicenseServer.StandardOutput.ReadLine()
+                AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() If Not oLicenseServer.HasExited Then oLicenseServer.Kill()
+                AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not oLicenseServer.HasExited Then oLicenseServer.Kill()
+            End If
+            Return "http://127.0.0.1:" & LICENSE_SERVER_PORT & "/"
+        End SyncLock
+    End Function
+
     ' Installs the default vendors into a new folder and returns the folder.
     Friend Function NewVendorFolder() As String
         Dim strPath As String = NewFolder("vendors")
