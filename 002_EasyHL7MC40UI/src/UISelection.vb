@@ -107,6 +107,14 @@ Public Class UISelection
 
     End Set
   End Property
+  Public Property Item(ByVal strItemKey As String) As String
+    Get
+      Return Value(strItemKey)
+    End Get
+    Friend Set(ByVal strValue As String)
+      Value(strItemKey) = strValue
+    End Set
+  End Property
   Public Property HL7DialogResult() As DialogResult
     'purpose: allows the user to set and reset the dialog result
     Get

@@ -194,17 +194,16 @@ Partial Class frmReports
         '
         'ImageList1
         '
-        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
-        Me.ImageList1.Images.SetKeyName(0, "REDLOGO")
-        Me.ImageList1.Images.SetKeyName(1, "BLUELOGO")
-        Me.ImageList1.Images.SetKeyName(2, "BROWNLOGO")
-        Me.ImageList1.Images.SetKeyName(3, "GREENPLUS")
-        Me.ImageList1.Images.SetKeyName(4, "GLOBE")
-        Me.ImageList1.Images.SetKeyName(5, "GREEN")
-        Me.ImageList1.Images.SetKeyName(6, "RED")
-        Me.ImageList1.Images.SetKeyName(7, "BLUE")
-        Me.ImageList1.Images.SetKeyName(8, "PLAY")
+        Me.ImageList1.Images.Add("REDLOGO", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
+        Me.ImageList1.Images.Add("BLUELOGO", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
+        Me.ImageList1.Images.Add("BROWNLOGO", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
+        Me.ImageList1.Images.Add("GREENPLUS", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
+        Me.ImageList1.Images.Add("GLOBE", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
+        Me.ImageList1.Images.Add("GREEN", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
+        Me.ImageList1.Images.Add("RED", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
+        Me.ImageList1.Images.Add("BLUE", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
+        Me.ImageList1.Images.Add("PLAY", Global.EasyHL7MC40_UI.My.Resources.Resources.tick_16)
         '
         'TabPage2
         '

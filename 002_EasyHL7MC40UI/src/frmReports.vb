@@ -49,7 +49,7 @@ Friend Class frmReports
     Dim MyDataTypesXML As String = ""
     Dim myMessageXML As String = ""
     Dim MyTablesRS As ADODB.Recordset
-    Dim myXML As clsHTXML
+    Dim myXML As MC40XML
     Dim IsLoaded As Boolean
     Dim _ShowAnnotations As Boolean = True
     Dim _ShowInstructions As Boolean = False
@@ -476,7 +476,7 @@ Friend Class frmReports
             RTFRS.Fields.Append("RTF", ADODB.DataTypeEnum.adLongVarChar, Integer.MaxValue, ADODB.FieldAttributeEnum.adFldIsNullable)
             RTFRS.Open(, , ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockBatchOptimistic)
 
-            myXML = New clsHTXML
+            myXML = New MC40XML
             Me.VL2.Text = oVendor.VendorName
             Me.VL4.Text = oVendor.VendorVersion
             If (IsMessageReport = False) Then

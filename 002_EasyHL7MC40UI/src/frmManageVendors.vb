@@ -1,0 +1,257 @@
+Imports EasyHL7MC40
+
+''' <summary>
+''' Lists the vendors installed in strVendorPath. For the selected vendor: Properties
+''' (frmVendorProperties) and Segments (frmEditSegments) need VendorEditingEnabled, New (a copy,
+''' frmNewVendor) needs AllowCreate, Export AllowExport, Delete AllowDelete; Import needs
+''' AllowImport. blnUpdated is True after any change.
+''' </summary>
+Friend Class frmManageVendors
+
+    Friend MyAccess As UserInterfaces.TWHL7VendorAccessLevel
+    Friend strProductName As String = ""
+    Friend strVendorID As String = ""
+    Friend strVendorName As String = ""
+    Friend strVendorPath As String = ""
+    Friend strVendorVersion As String = ""
+    Friend HelpURL As String = ""
+    Friend Website As String = ""
+    Friend AboutString As String = ""
+    Friend blnUpdated As Boolean = False
+    Friend LastError As String = ""
+    Private oVDS As EHVendorDataClass
+
+    Private Sub frmManageVendors_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim blnLoaded As Boolean = LoadVendors(strVendorID)
+        SetAccess(blnLoaded)
+        If Not blnLoaded Then MessageBox.Show(LastError, "Error Loading Vendors")
+    End Sub
+
+    ''' <summary>
+    ''' Each button is available only when its MyAccess flag allows it and the folder loaded.
+    ''' </summary>
+    Friend Sub SetAccess(ByVal blnLoaded As Boolean)
+        Dim blnHaveAccess As Boolean = blnLoaded AndAlso MyAccess IsNot Nothing
+        btnProperties.Enabled = blnHaveAccess AndAlso MyAccess.VendorEditingEnabled
+        btnSegments.Enabled = blnHaveAccess AndAlso MyAccess.VendorEditingEnabled
+        btnNew.Enabled = blnHaveAccess AndAlso MyAccess.AllowCreate
+        btnImport.Enabled = blnHaveAccess AndAlso MyAccess.AllowImport
+        btnExport.Enabled = blnHaveAccess AndAlso MyAccess.AllowExport
+        btnDelete.Enabled = blnHaveAccess AndAlso MyAccess.AllowDelete
+    End Sub
+
+    ''' <summary>
+    ''' (Re)reads the vendor list of strVendorPath and selects strSelectID. Shows nothing; failures
+    ''' go to LastError.
+    ''' </summary>
+    Friend Function LoadVendors(ByVal strSelectID As String) As Boolean
+        Try
+            LastError = ""
+            lvVendors.Items.Clear()
+            txtPath.Text = strVendorPath
+            oVDS = New EHVendorDataClass(strVendorPath)
+            If Not oVDS.VerifyDataStore() Then
+                LastError = oVDS.LastError
+                Return False
+            End If
+            Dim dv As New DataView(oVDS.HL7VendorsTable)
+            dv.Sort = "Vendor, Version"
+            Dim itmDefault As ListViewItem = Nothing
+            lvVendors.BeginUpdate()
+            For i As Integer = 0 To dv.Count - 1
+                Dim itm As New ListViewItem(CStr(dv(i)("Vendor") & ""))
+                itm.SubItems.Add(CStr(dv(i)("Version") & ""))
+                itm.SubItems.Add(CStr(dv(i)("Description") & ""))
+                itm.Tag = CStr(dv(i)("ItemGUID") & "")
+                lvVendors.Items.Add(itm)
+                If CStr(itm.Tag).ToUpper = (strSelectID & "").ToUpper Then itmDefault = itm
+            Next
+            lvVendors.EndUpdate()
+            If itmDefault Is Nothing AndAlso lvVendors.Items.Count > 0 Then itmDefault = lvVendors.Items(0)
+            If itmDefault IsNot Nothing Then
+                itmDefault.Selected = True
+                itmDefault.Focused = True
+                itmDefault.EnsureVisible()
+            End If
+            Return True
+        Catch ex As Exception
+            LastError = ex.Message
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The selected list entry, or Nothing after telling the user to choose one.
+    ''' </summary>
+    Private Function SelectedVendor() As ListViewItem
+        Dim itm As ListViewItem = SelectedItem()
+        If itm Is Nothing Then MessageBox.Show("Please choose a vendor.", "Vendors")
+        Return itm
+    End Function
+
+    Private Sub btnProperties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProperties.Click
+        Try
+            Dim itm As ListViewItem = SelectedVendor()
+            If itm Is Nothing Then Exit Sub
+            Dim frm As New frmVendorProperties
+            frm.TopMost = TopMost
+            frm.MyAccess = MyAccess
+            frm.strProductName = strProductName
+            frm.strVendorPath = strVendorPath
+            frm.strVendorID = CStr(itm.Tag)
+            frm.strVendorName = itm.Text
+            frm.strVendorVersion = itm.SubItems(1).Text
+            frm.HelpURL = HelpURL
+            frm.ShowDialog(Me)
+            If frm._BlnUpdated Then
+                blnUpdated = True
+                LoadVendors(CStr(itm.Tag))
+            End If
+            frm.Dispose()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error")
+        End Try
+    End Sub
+
+    Private Sub btnSegments_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSegments.Click
+        Try
+            Dim itm As ListViewItem = SelectedVendor()
+            If itm Is Nothing Then Exit Sub
+            Dim frm As New frmEditSegments
+            frm.TopMost = TopMost
+            frm.MyAccess = MyAccess
+            frm.strProductName = strProductName
+            frm.strVendorPath = strVendorPath
+            frm.strVendorID = CStr(itm.Tag)
+            frm.strVendorName = itm.Text
+            frm.strVendorVersion = itm.SubItems(1).Text
+            frm.ShowDialog(Me)
+            If frm.blnUpdated Then blnUpdated = True
+            frm.Dispose()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error")
+        End Try
+    End Sub
+
+    Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
+        Try
+            Dim itm As ListViewItem = SelectedVendor()
+            If itm Is Nothing Then Exit Sub
+            Dim frm As New frmNewVendor
+            frm.TopMost = TopMost
+            frm.strVendorPath = strVendorPath
+            frm.strVendorID = CStr(itm.Tag)
+            frm.strVendorName = itm.Text
+            frm.strVendorVersion = itm.SubItems(1).Text
+            frm.strVendorDescription = itm.SubItems(2).Text
+            If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                blnUpdated = True
+                LoadVendors(frm.strVendorID)
+            End If
+            frm.Dispose()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Imports a vendor definition file (as written by Export) into strVendorPath and reloads.
+    ''' </summary>
+    Friend Function ImportVendorFile(ByVal strFileName As String) As Boolean
+        Try
+            LastError = ""
+            If Not oVDS.ImportVendor(strFileName) Then
+                LastError = oVDS.LastError
+                Return False
+            End If
+            blnUpdated = True
+            LoadVendors("")
+            Return True
+        Catch ex As Exception
+            LastError = ex.Message
+            Return False
+        End Try
+    End Function
+
+    Private Sub btnImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImport.Click
+        Try
+            If ImportFileDialog1.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If Not ImportVendorFile(ImportFileDialog1.FileName) Then
+                MessageBox.Show(LastError, "Error Importing Vendor")
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error")
+        End Try
+    End Sub
+
+    Private Sub btnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExport.Click
+        Try
+            Dim itm As ListViewItem = SelectedVendor()
+            If itm Is Nothing Then Exit Sub
+            ExportFileDialog1.FileName = oVDS.FileTitleSafeString(itm.Text & "." & itm.SubItems(1).Text & ".vDef")
+            If ExportFileDialog1.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If Not oVDS.ExportVendor(CStr(itm.Tag), ExportFileDialog1.FileName) Then
+                MessageBox.Show(oVDS.LastError, "Error Exporting Vendor")
+                Exit Sub
+            End If
+            MessageBox.Show("The vendor definition has been exported to:" & CommonFunctions.DoubleSpace() & _
+                            "[" & ExportFileDialog1.FileName & "]", "Export Completed", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Deletes a vendor and its definition file from strVendorPath, then reloads. The vendor the
+    ''' caller has open (strVendorID) is refused.
+    ''' </summary>
+    Friend Function DeleteVendor(ByVal strID As String) As Boolean
+        Try
+            LastError = ""
+            If strID.ToUpper = strVendorID.ToUpper Then
+                LastError = "The vendor currently in use cannot be deleted."
+                Return False
+            End If
+            If Not oVDS.DeleteAVendorPermanently(strID) Then
+                LastError = oVDS.LastError
+                Return False
+            End If
+            blnUpdated = True
+            LoadVendors(strVendorID)
+            Return True
+        Catch ex As Exception
+            LastError = ex.Message
+            Return False
+        End Try
+    End Function
+
+    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
+        Try
+            Dim itm As ListViewItem = SelectedVendor()
+            If itm Is Nothing Then Exit Sub
+            If MessageBox.Show("Permanently delete the vendor [" & itm.Text & "] version [" & itm.SubItems(1).Text & "]?", _
+                               "Delete Vendor", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Sub
+            If Not DeleteVendor(CStr(itm.Tag)) Then
+                MessageBox.Show(LastError, "Error Deleting Vendor")
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error")
+        End Try
+    End Sub
+
+    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
+        DialogResult = Windows.Forms.DialogResult.OK
+    End Sub
+
+    ''' <summary>
+    ''' The selected entry or Nothing. Reads Items, since Mono leaves SelectedItems empty until the
+    ''' list has a window handle.
+    ''' </summary>
+    Private Function SelectedItem() As ListViewItem
+        For Each itm As ListViewItem In lvVendors.Items
+            If itm.Selected Then Return itm
+        Next
+        Return Nothing
+    End Function
+
+End Class
