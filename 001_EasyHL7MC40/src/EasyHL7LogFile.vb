@@ -538,6 +538,7 @@ Public Class EasyHL7LogFile
                 End If
             End If
 
+            ClearFSObjects()
             _LogThread = Nothing
             _MyStatus = EasyHL7LogFileStatus.enStopped
 
@@ -577,6 +578,7 @@ Public Class EasyHL7LogFile
             Dim nCount As Integer = 0
             ' Closing first makes the first WriteLogEntry reopen the file.
             ClearFSObjects()
+            _Cancelled = False
 
             For nCount = 0 To oList.Count - 1
                 WriteLogEntry(oList(nCount))
