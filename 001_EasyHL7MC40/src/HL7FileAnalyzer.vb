@@ -585,7 +585,7 @@ ThereIsError:
                         If .AllIsLoaded Then
                             ' ---------------------------------------------------------------
                             retFP.MessageEnd = MyManager.nFileSize
-                            retFP.MessageSize = retFP.MessageEnd - retFP.MessageStart
+                            retFP.MessageSize = retFP.MessageEnd - retFP.MessageStart + 1
                             ' ---------------------------------------------------------------
                             MyManager.nMessageCount += 1
                             ' ---------------------------------------------------------------

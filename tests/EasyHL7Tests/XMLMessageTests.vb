@@ -1,0 +1,65 @@
+Imports System.Xml
+
+Public Class XMLMessageTests
+
+    <Fact>
+    Public Sub TurnsHL7IntoXMLAndBackIntoTheSameHL7()
+        Dim oMsg As EasyHL7XMLMessage = OpenDefaultVendor("2.5").NewHL7XMLMessage()
+        Assert.True(oMsg.CreateFromHL7(ADT_A01), oMsg.LastError)
+
+        Dim oDoc As New XmlDocument()
+        oDoc.LoadXml(oMsg.HL7XML)
+        Dim oPIDName As XmlNode = oDoc.SelectSingleNode("/HL7MESSAGE/SEGMENT[@NAME='PID']/FIELD5")
+        Assert.Equal("DOE", oPIDName.SelectSingleNode("COMPONENT1").InnerText)
+        Assert.Equal("JOHN", oPIDName.SelectSingleNode("COMPONENT2").InnerText)
+        Assert.Equal(3, oDoc.SelectNodes("/HL7MESSAGE/SEGMENT").Count)
+
+        ' Written segments end with a field separator before the segment delimiter.
+        Assert.Equal(ADT_A01.Replace(vbCr, "|" & vbCr), oMsg.HL7)
+    End Sub
+
+    <Fact>
+    Public Sub LooksUpFieldDefinitionsOfTheVendor()
+        Dim oMsg As EasyHL7XMLMessage = OpenDefaultVendor("2.5").NewHL7XMLMessage()
+        Assert.True(oMsg.CreateFromHL7(ADT_A01), oMsg.LastError)
+        Dim oPID As XmlElement = oMsg.GetSegment("PID")
+        Assert.Equal("XPN", oMsg.GetFieldType(oPID, 5))
+        Assert.Equal(250, oMsg.GetFieldLength(oPID, 5))
+        Assert.Equal("Patient Name", oMsg.GetFieldDescription(oPID, 5))
+        Assert.Equal(1, oMsg.GetHL7TableID(oPID, 8))
+        Dim oType As HL7DataType = oMsg.GetDataType("XPN")
+        Assert.Equal("Extended Person Name", oType.Description)
+        Assert.Equal(8, oType.Components)
+
+        Assert.Equal("", oMsg.GetFieldType(oPID, 99))
+        Assert.StartsWith("Field 99 does not exist", oMsg.LastError)
+        Assert.Null(oMsg.GetDataType("QQQ"))
+    End Sub
+
+    <Fact>
+    Public Sub KeepsUndefinedSegmentsAndEscapedData()
+        Dim strHL7 As String = ADT_A01 & "ZZ1|a\F\b^c" & vbCr
+        Dim oMsg As EasyHL7XMLMessage = OpenDefaultVendor("2.5").NewHL7XMLMessage()
+        Assert.True(oMsg.CreateFromHL7(strHL7), oMsg.LastError)
+        Dim oZZ1 As XmlElement = oMsg.GetSegment("ZZ1")
+        Assert.Equal("Segment not defined", oZZ1.GetAttribute("DESCRIPTION"))
+        Assert.Equal("a|b", oMsg.GetEscFieldValue(oZZ1, 1, 1))
+        Assert.EndsWith(vbCr & "ZZ1|a\F\b^c" & vbCr, oMsg.HL7)
+
+        Dim oCopy As EasyHL7XMLMessage = OpenDefaultVendor("2.5").NewHL7XMLMessage()
+        Assert.True(oCopy.CreateFromXML(oMsg.HL7XML), oCopy.LastError)
+        Assert.Equal(oMsg.HL7, oCopy.HL7)
+    End Sub
+
+    <Fact>
+    Public Sub RefusesTextThatIsNotAnHL7Message()
+        Dim oMsg As EasyHL7XMLMessage = OpenDefaultVendor("2.5").NewHL7XMLMessage()
+        Assert.False(oMsg.CreateFromHL7("MSH|^~\&"))
+        Assert.Equal("Invalid hl7 message", oMsg.LastError)
+        Assert.False(oMsg.CreateFromHL7("PID|1||12345^^^HOSP^MR"))
+        Assert.Equal("Invalid hl7 message", oMsg.LastError)
+        Assert.False(oMsg.CreateFromXML("<OTHER/>"))
+        Assert.Equal("Not an EasyHL7 XML File", oMsg.LastError)
+    End Sub
+
+End Class
