@@ -55,6 +55,15 @@ Namespace My
                 Me("LASTLOGONID") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public ReadOnly Property LICENSEMANAGERURL() As String
+            Get
+                Return CType(Me("LICENSEMANAGERURL"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
