@@ -19,6 +19,7 @@ Friend Module TestSupport
 
     Friend Const LICENSE_SERVER_PORT As Integer = 18931
     Private oLicenseServer As Process = Nothing
+    Friend LicenseServerDataFile As String = ""
 
     ' Starts the stand-in licence service once, on a copy of its data file, for the rest of the run.
     Friend Function StartLicenseServer() As String
@@ -30,12 +31,16 @@ Friend Module TestSupport
                 Loop
                 Dim strBin As String = Path.Combine(strDir, "stubs/LicenseServer/bin/Debug/net48")
                 Dim strData As String = Path.Combine(NewFolder("licenseserver"), "LicenseServerData.xml")
+                LicenseServerDataFile = strData
                 File.Copy(Path.Combine(strBin, "LicenseServerData.xml"), strData)
                 Dim oStart As New ProcessStartInfo("mono", """" & Path.Combine(strBin, "LicenseServer.exe") & """ " & LICENSE_SERVER_PORT & " """ & strData & """")
                 oStart.UseShellExecute = False
                 oStart.RedirectStandardOutput = True
+                oStart.RedirectStandardError = True
                 oLicenseServer = Process.Start(oStart)
                 oLicenseServer.StandardOutput.ReadLine()
+                Threading.Tasks.Task.Run(Sub() oLicenseServer.StandardOutput.ReadToEnd())
+                Threading.Tasks.Task.Run(Sub() oLicenseServer.StandardError.ReadToEnd())
                 AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() If Not oLicenseServer.HasExited Then oLicenseServer.Kill()
                 AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not oLicenseServer.HasExited Then oLicenseServer.Kill()
             End If
