@@ -145,6 +145,8 @@ Friend Class frmChooseTable
             frm.ShowDialog(Me)
             If frm.blnUpdated Then
                 blnUpdated = True
+                intTableID = SaveTableName(intTableID, frm.strTableName, frm.strTableOwner)
+                If intTableID < 0 Then MessageBox.Show(LastError, "Error Saving Table")
                 LoadTables(intTableID)
             End If
             frm.Dispose()
@@ -152,6 +154,41 @@ Friend Class frmChooseTable
             MessageBox.Show(ex.Message, "Error")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Writes the name and owner frmAddEditTable returns into the vendor file's table list; a new
+    ''' table (ID 0, whose codes frmAddEditTable saved under ID 0) gets the next free ID first.
+    ''' Returns the table's ID, or -1 with LastError set.
+    ''' </summary>
+    Friend Function SaveTableName(ByVal intTableID As Integer, ByVal strName As String, ByVal strOwner As String) As Integer
+        Try
+            oVDS = New EHVendorDataClass(strVendorName, strVendorVersion, strVendorPath)
+            Dim dtNames As DataTable = oVDS(VDSTableIdentifier.EN_TableNames)
+            Dim row As DataRow
+            If intTableID = 0 Then
+                intTableID = CInt(Val(dtNames.Compute("Max(TableID)", "") & "")) + 1
+                For Each rowCode As DataRow In oVDS(VDSTableIdentifier.EN_TableDetails).Select("TableID = 0")
+                    rowCode("TableID") = intTableID
+                Next
+                row = dtNames.NewRow
+                row("TableID") = intTableID
+                row("ItemGUID") = Guid.NewGuid.ToString
+                row("Vendor") = strVendorName
+                row("Version") = strVendorVersion
+                dtNames.Rows.Add(row)
+            Else
+                row = dtNames.Select("TableID = " & intTableID.ToString)(0)
+            End If
+            row("TableName") = strName
+            If dtNames.Columns.Contains("SysUser") Then row("SysUser") = strOwner.ToUpper
+            oVDS._HL7VendorDS.AcceptChanges()
+            oVDS._HL7VendorDS.WriteXml(oVDS.VendorDataSetFileName(strVendorName, strVendorVersion), XmlWriteMode.WriteSchema)
+            Return intTableID
+        Catch ex As Exception
+            LastError = ex.Message
+            Return -1
+        End Try
+    End Function
 
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         EditTable(0, "", "", "")
