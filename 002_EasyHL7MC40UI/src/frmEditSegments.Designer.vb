@@ -258,7 +258,7 @@ Partial Class frmEditSegments
         '
         'SEGMENT
         '
-        Me.SEGMENT.DataPropertyName = "SEGMENT"
+        Me.SEGMENT.DataPropertyName = "Segment"
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.LightGray
         DataGridViewCellStyle1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.SEGMENT.DefaultCellStyle = DataGridViewCellStyle1
@@ -278,6 +278,7 @@ Partial Class frmEditSegments
         Me.DESCRIPTION.DefaultCellStyle = DataGridViewCellStyle2
         Me.DESCRIPTION.HeaderText = "Segment Description"
         Me.DESCRIPTION.MaxInputLength = 100
+        Me.DESCRIPTION.MinimumWidth = 300
         Me.DESCRIPTION.Name = "DESCRIPTION"
         Me.DESCRIPTION.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         Me.DESCRIPTION.ToolTipText = "HL7 Segment Description"

@@ -67,3 +67,104 @@ Friend Module TestSupport
     End Function
 
 End Module
+
+''' <summary>
+''' Drives modal dialogs from a WinForms timer: each tick looks at the newest visible form and, when its type
+''' matches the next step and it is active, runs that step posted to the form. A message box no step expects is answered with
+''' its first button, logged and fails the script. Steps that fail, or a script that stalls past its time, close the dialogs.
+''' </summary>
+Friend Class FormScript
+    Implements IDisposable
+
+    Private ReadOnly oSteps As New List(Of KeyValuePair(Of String, Action(Of Form)))
+    Private nStep As Integer = 0
+    Private oLastTop As Form = Nothing
+    Private nTopTicks As Integer = 0
+    Private blnBusy As Boolean = False
+    Private dtEnd As DateTime
+    Private WithEvents oTimer As New System.Windows.Forms.Timer With {.Interval = 200}
+    Friend ReadOnly Log As New List(Of String)
+    Friend Failed As Boolean = False
+
+    Friend Function [Then](ByVal strForm As String, ByVal oAction As Action(Of Form)) As FormScript
+        oSteps.Add(New KeyValuePair(Of String, Action(Of Form))(strForm, oAction))
+        Return Me
+    End Function
+
+    Friend Sub Start(Optional ByVal nSeconds As Integer = 60)
+        dtEnd = DateTime.Now.AddSeconds(nSeconds)
+        oTimer.Start()
+    End Sub
+
+    Friend Sub AssertDone()
+        Assert.True(Not Failed AndAlso nStep = oSteps.Count, "step " & nStep & " of " & oSteps.Count & vbLf & String.Join(vbLf, Log))
+    End Sub
+
+    ' The caption and, for a message box, its text.
+    Friend Shared Function MessageText(ByVal f As Form) As String
+        Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        If fi Is Nothing Then Return f.Text
+        Return f.Text & ": " & CStr(fi.GetValue(f))
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal c As Control, ByVal oTest As Func(Of T, Boolean)) As T
+        For Each x As Control In c.Controls
+            If TypeOf x Is T AndAlso oTest(CType(x, T)) Then Return CType(x, T)
+            Dim y As T = Find(Of T)(x, oTest)
+            If y IsNot Nothing Then Return y
+        Next
+        Return Nothing
+    End Function
+
+    ' Presses the button captioned strText ("&" ignored) anywhere on the form.
+    Friend Shared Sub Click(ByVal f As Form, ByVal strText As String)
+        Find(Of Button)(f, Function(b) b.Text.Replace("&", "") = strText).PerformClick()
+    End Sub
+
+    ' Types the full path into a file dialog and presses its Open/Save button.
+    Friend Shared Sub ChooseFile(ByVal f As Form, ByVal strPath As String)
+        Find(Of ComboBox)(f, Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = strPath
+        Find(Of Button)(f, Function(b) b.Text.Replace("&", "") = "Open" OrElse b.Text.Replace("&", "") = "Save").PerformClick()
+    End Sub
+
+    Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
+        If blnBusy Then Return
+        Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible)
+        If f Is Nothing Then Return
+        Dim strName As String = f.GetType().Name
+        ' A step waits until its form has been active for a tick (Activated has run), or for 3 s where the window
+        ' manager never activates it.
+        nTopTicks = If(f Is oLastTop, nTopTicks + 1, 0)
+        oLastTop = f
+        If Not (f Is Form.ActiveForm AndAlso nTopTicks >= 1) AndAlso nTopTicks < 15 Then Return
+        If Failed OrElse DateTime.Now > dtEnd Then
+            If Not Failed Then Log.Add("stalled on " & strName & " " & MessageText(f))
+            Failed = True
+            f.Close()
+        ElseIf nStep < oSteps.Count AndAlso oSteps(nStep).Key = strName Then
+            Dim oAction As Action(Of Form) = oSteps(nStep).Value
+            nStep += 1
+            Log.Add(strName & " " & MessageText(f))
+            blnBusy = True
+            f.BeginInvoke(New MethodInvoker(Sub()
+                                                blnBusy = False
+                                                Try
+                                                    oAction(f)
+                                                Catch ex As Exception
+                                                    Log.Add("step " & nStep & " failed: " & ex.ToString())
+                                                    Failed = True
+                                                End Try
+                                            End Sub))
+        ElseIf strName = "MessageBoxForm" Then
+            Log.Add("unscripted " & MessageText(f))
+            Failed = True
+            Find(Of Button)(f, Function(b) True).PerformClick()
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oTimer.Stop()
+        oTimer.Dispose()
+    End Sub
+
+End Class
