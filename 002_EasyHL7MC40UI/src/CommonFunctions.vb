@@ -457,4 +457,69 @@ bye:
 
 #End Region
 
+    ''' <summary>
+    ''' The selected entry of lv or Nothing. Reads Items, since Mono leaves SelectedItems empty until
+    ''' the list has a window handle.
+    ''' </summary>
+    Friend Function SelectedListItem(ByVal lv As ListView) As ListViewItem
+        For Each itm As ListViewItem In lv.Items
+            If itm.Selected Then Return itm
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Selects, focuses and shows itm; when itm is Nothing and blnFirstIfNone is set, the first entry
+    ''' of lv. Nothing left selects nothing.
+    ''' </summary>
+    Friend Sub SelectListItem(ByVal lv As ListView, ByVal itm As ListViewItem, Optional ByVal blnFirstIfNone As Boolean = False)
+        If itm Is Nothing AndAlso blnFirstIfNone AndAlso lv.Items.Count > 0 Then itm = lv.Items(0)
+        If itm Is Nothing Then Exit Sub
+        itm.Selected = True
+        itm.Focused = True
+        itm.EnsureVisible()
+    End Sub
+
+    ''' <summary>
+    ''' Adds the vendors of dtVendors to lv, sorted by Vendor, Version (columns Vendor, Version,
+    ''' Description; Tag = ItemGUID). Returns the last entry whose ItemGUID is strSelectID, or Nothing;
+    ''' selects nothing. There is no Try, so errors reach the caller.
+    ''' </summary>
+    Friend Function FillVendorList(ByVal lv As ListView, ByVal dtVendors As DataTable, ByVal strSelectID As String) As ListViewItem
+        Dim dv As New DataView(dtVendors)
+        dv.Sort = "Vendor, Version"
+        Dim itmFound As ListViewItem = Nothing
+        lv.BeginUpdate()
+        For i As Integer = 0 To dv.Count - 1
+            Dim itm As New ListViewItem(CStr(dv(i)("Vendor") & ""))
+            itm.SubItems.Add(CStr(dv(i)("Version") & ""))
+            itm.SubItems.Add(CStr(dv(i)("Description") & ""))
+            itm.Tag = CStr(dv(i)("ItemGUID") & "")
+            lv.Items.Add(itm)
+            If CStr(itm.Tag).ToUpper = (strSelectID & "").ToUpper Then itmFound = itm
+        Next
+        lv.EndUpdate()
+        Return itmFound
+    End Function
+
+    ''' <summary>
+    ''' Adds the data types of dtTypes to lv, sorted by HL7Type (columns HL7Type, Description).
+    ''' Returns the last entry whose type is strSelect (any case), or Nothing; selects nothing. There
+    ''' is no Try, so errors reach the caller.
+    ''' </summary>
+    Friend Function FillDataTypeList(ByVal lv As ListView, ByVal dtTypes As DataTable, ByVal strSelect As String) As ListViewItem
+        Dim dv As New DataView(dtTypes)
+        dv.Sort = "HL7Type"
+        Dim itmFound As ListViewItem = Nothing
+        lv.BeginUpdate()
+        For i As Integer = 0 To dv.Count - 1
+            Dim itm As New ListViewItem(CStr(dv(i)("HL7TYPE") & ""))
+            itm.SubItems.Add(CStr(dv(i)("DESCRIPTION") & ""))
+            lv.Items.Add(itm)
+            If itm.Text.ToUpper = (strSelect & "").ToUpper Then itmFound = itm
+        Next
+        lv.EndUpdate()
+        Return itmFound
+    End Function
+
 End Module

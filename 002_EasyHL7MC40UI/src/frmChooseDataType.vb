@@ -37,22 +37,7 @@ Friend Class frmChooseDataType
             ' An empty selector is not read, since reading one sets its result to Abort.
             Dim strDefault As String = ""
             If _Selector IsNot Nothing AndAlso _Selector.ValuesCount > 0 Then strDefault = _Selector("DATATYPE").ToUpper
-            Dim dv As New DataView(oVDS(VDSTableIdentifier.EN_DataTypes))
-            dv.Sort = "HL7Type"
-            Dim itmDefault As ListViewItem = Nothing
-            lvTypes.BeginUpdate()
-            For i As Integer = 0 To dv.Count - 1
-                Dim itm As New ListViewItem(CStr(dv(i)("HL7TYPE") & ""))
-                itm.SubItems.Add(CStr(dv(i)("DESCRIPTION") & ""))
-                lvTypes.Items.Add(itm)
-                If itm.Text.ToUpper = strDefault Then itmDefault = itm
-            Next
-            lvTypes.EndUpdate()
-            If itmDefault IsNot Nothing Then
-                itmDefault.Selected = True
-                itmDefault.Focused = True
-                itmDefault.EnsureVisible()
-            End If
+            CommonFunctions.SelectListItem(lvTypes, CommonFunctions.FillDataTypeList(lvTypes, oVDS(VDSTableIdentifier.EN_DataTypes), strDefault))
             Return True
         Catch ex As Exception
             LastError = ex.Message
@@ -81,11 +66,11 @@ Friend Class frmChooseDataType
     ''' </summary>
     Friend Function SaveChoice() As Boolean
         Try
-            If SelectedItem() Is Nothing Then
+            If CommonFunctions.SelectedListItem(lvTypes) Is Nothing Then
                 LastError = "No data type selected"
                 Return False
             End If
-            Dim itm As ListViewItem = SelectedItem()
+            Dim itm As ListViewItem = CommonFunctions.SelectedListItem(lvTypes)
             If _Selector Is Nothing Then _Selector = New UISelection
             _Selector("DATATYPE") = itm.Text
             _Selector("DATATYPEDESCRIPTION") = itm.SubItems(1).Text
@@ -108,16 +93,5 @@ Friend Class frmChooseDataType
     Private Sub lvTypes_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvTypes.DoubleClick
         If btnOK.Enabled Then btnOK.PerformClick()
     End Sub
-
-    ''' <summary>
-    ''' The selected entry or Nothing. Reads Items, since Mono leaves SelectedItems empty until the
-    ''' list has a window handle.
-    ''' </summary>
-    Private Function SelectedItem() As ListViewItem
-        For Each itm As ListViewItem In lvTypes.Items
-            If itm.Selected Then Return itm
-        Next
-        Return Nothing
-    End Function
 
 End Class

@@ -75,11 +75,7 @@ Friend Class frmChooseTable
                 If CommonFunctions.ToInteger(itm.Text, -1) = intSelectID Then itmDefault = itm
             Next
             lvTables.EndUpdate()
-            If itmDefault IsNot Nothing Then
-                itmDefault.Selected = True
-                itmDefault.Focused = True
-                itmDefault.EnsureVisible()
-            End If
+            CommonFunctions.SelectListItem(lvTables, itmDefault)
             Return True
         Catch ex As Exception
             LastError = ex.Message
@@ -93,11 +89,11 @@ Friend Class frmChooseTable
     ''' </summary>
     Friend Function SaveChoice() As Boolean
         Try
-            If SelectedItem() Is Nothing Then
+            If CommonFunctions.SelectedListItem(lvTables) Is Nothing Then
                 LastError = "No table selected"
                 Return False
             End If
-            Dim itm As ListViewItem = SelectedItem()
+            Dim itm As ListViewItem = CommonFunctions.SelectedListItem(lvTables)
             intDefaultTableID = CommonFunctions.ToInteger(itm.Text, 0)
             If intDefaultTableID = 0 Then
                 strTableName = ""
@@ -195,7 +191,7 @@ Friend Class frmChooseTable
     End Sub
 
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
-        Dim itm As ListViewItem = SelectedItem()
+        Dim itm As ListViewItem = CommonFunctions.SelectedListItem(lvTables)
         If itm Is Nothing OrElse CommonFunctions.ToInteger(itm.Text, 0) = 0 Then
             MessageBox.Show("Please choose a table.", "Edit Table")
             Exit Sub
@@ -204,16 +200,5 @@ Friend Class frmChooseTable
             EditTable(CommonFunctions.ToInteger(.Text, 0), .SubItems(1).Text, .SubItems(2).Text, .SubItems(3).Text)
         End With
     End Sub
-
-    ''' <summary>
-    ''' The selected entry or Nothing. Reads Items, since Mono leaves SelectedItems empty until the
-    ''' list has a window handle.
-    ''' </summary>
-    Private Function SelectedItem() As ListViewItem
-        For Each itm As ListViewItem In lvTables.Items
-            If itm.Selected Then Return itm
-        Next
-        Return Nothing
-    End Function
 
 End Class

@@ -35,28 +35,15 @@ Friend Class frmChooseVendor
                 LastError = oVDS.LastError
                 Return False
             End If
-            Dim dv As New DataView(oVDS.HL7VendorsTable)
-            dv.Sort = "Vendor, Version"
-            Dim itmDefault As ListViewItem = Nothing
-            lvVendors.BeginUpdate()
-            For i As Integer = 0 To dv.Count - 1
-                Dim itm As New ListViewItem(CStr(dv(i)("Vendor") & ""))
-                itm.SubItems.Add(CStr(dv(i)("Version") & ""))
-                itm.SubItems.Add(CStr(dv(i)("Description") & ""))
-                itm.Tag = CStr(dv(i)("ItemGUID") & "")
-                lvVendors.Items.Add(itm)
-                If Len(strVendorID) > 0 Then
-                    If CStr(itm.Tag).ToUpper = strVendorID.ToUpper Then itmDefault = itm
-                ElseIf itm.Text.ToUpper = (strVendorName & "").ToUpper AndAlso itm.SubItems(1).Text = strVendorVersion Then
-                    itmDefault = itm
-                End If
-            Next
-            lvVendors.EndUpdate()
-            If itmDefault IsNot Nothing Then
-                itmDefault.Selected = True
-                itmDefault.Focused = True
-                itmDefault.EnsureVisible()
+            Dim itmDefault As ListViewItem = CommonFunctions.FillVendorList(lvVendors, oVDS.HL7VendorsTable, strVendorID)
+            If Len(strVendorID) = 0 Then
+                ' No ID given: the entry of strVendorName and strVendorVersion.
+                itmDefault = Nothing
+                For Each itm As ListViewItem In lvVendors.Items
+                    If itm.Text.ToUpper = (strVendorName & "").ToUpper AndAlso itm.SubItems(1).Text = strVendorVersion Then itmDefault = itm
+                Next
             End If
+            CommonFunctions.SelectListItem(lvVendors, itmDefault)
             Return True
         Catch ex As Exception
             LastError = ex.Message
@@ -69,11 +56,11 @@ Friend Class frmChooseVendor
     ''' nothing is selected.
     ''' </summary>
     Friend Function SaveChoice() As Boolean
-        If SelectedItem() Is Nothing Then
+        If CommonFunctions.SelectedListItem(lvVendors) Is Nothing Then
             LastError = "No vendor selected"
             Return False
         End If
-        With SelectedItem()
+        With CommonFunctions.SelectedListItem(lvVendors)
             strVendorID = CStr(.Tag)
             strVendorName = .Text
             strVendorVersion = .SubItems(1).Text
@@ -92,16 +79,5 @@ Friend Class frmChooseVendor
     Private Sub lvVendors_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvVendors.DoubleClick
         If btnOK.Enabled Then btnOK.PerformClick()
     End Sub
-
-    ''' <summary>
-    ''' The selected entry or Nothing. Reads Items, since Mono leaves SelectedItems empty until the
-    ''' list has a window handle.
-    ''' </summary>
-    Private Function SelectedItem() As ListViewItem
-        For Each itm As ListViewItem In lvVendors.Items
-            If itm.Selected Then Return itm
-        Next
-        Return Nothing
-    End Function
 
 End Class

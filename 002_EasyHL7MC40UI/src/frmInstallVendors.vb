@@ -52,25 +52,7 @@ Friend Class frmInstallVendors
                     Return False
                 End If
             End If
-            Dim dv As New DataView(oVDS.HL7VendorsTable)
-            dv.Sort = "Vendor, Version"
-            Dim itmDefault As ListViewItem = Nothing
-            lvVendors.BeginUpdate()
-            For i As Integer = 0 To dv.Count - 1
-                Dim itm As New ListViewItem(CStr(dv(i)("Vendor") & ""))
-                itm.SubItems.Add(CStr(dv(i)("Version") & ""))
-                itm.SubItems.Add(CStr(dv(i)("Description") & ""))
-                itm.Tag = CStr(dv(i)("ItemGUID") & "")
-                lvVendors.Items.Add(itm)
-                If CStr(itm.Tag).ToUpper = (strVendorID & "").ToUpper Then itmDefault = itm
-            Next
-            lvVendors.EndUpdate()
-            If itmDefault Is Nothing AndAlso lvVendors.Items.Count > 0 Then itmDefault = lvVendors.Items(0)
-            If itmDefault IsNot Nothing Then
-                itmDefault.Selected = True
-                itmDefault.Focused = True
-                itmDefault.EnsureVisible()
-            End If
+            CommonFunctions.SelectListItem(lvVendors, CommonFunctions.FillVendorList(lvVendors, oVDS.HL7VendorsTable, strVendorID), True)
             strLoadedPath = strPath
             Return True
         Catch ex As Exception
@@ -88,12 +70,12 @@ Friend Class frmInstallVendors
             LastError = "No usable vendor folder"
             Return False
         End If
-        If SelectedItem() Is Nothing Then
+        If CommonFunctions.SelectedListItem(lvVendors) Is Nothing Then
             LastError = "No vendor selected"
             Return False
         End If
         strVendorPath = strLoadedPath
-        With SelectedItem()
+        With CommonFunctions.SelectedListItem(lvVendors)
             strVendorID = CStr(.Tag)
             strVendorName = .Text
             strVendorVersion = .SubItems(1).Text
@@ -128,16 +110,5 @@ Friend Class frmInstallVendors
     Private Sub lvVendors_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvVendors.DoubleClick
         btnOK.PerformClick()
     End Sub
-
-    ''' <summary>
-    ''' The selected entry or Nothing. Reads Items, since Mono leaves SelectedItems empty until the
-    ''' list has a window handle.
-    ''' </summary>
-    Private Function SelectedItem() As ListViewItem
-        For Each itm As ListViewItem In lvVendors.Items
-            If itm.Selected Then Return itm
-        Next
-        Return Nothing
-    End Function
 
 End Class

@@ -40,22 +40,7 @@ Friend Class frmManageDataTypes
                 LastError = "Error opening vendor: " & oVDS.LastError
                 Return False
             End If
-            Dim dv As New DataView(oVDS(VDSTableIdentifier.EN_DataTypes))
-            dv.Sort = "HL7Type"
-            Dim itmDefault As ListViewItem = Nothing
-            lvTypes.BeginUpdate()
-            For i As Integer = 0 To dv.Count - 1
-                Dim itm As New ListViewItem(CStr(dv(i)("HL7TYPE") & ""))
-                itm.SubItems.Add(CStr(dv(i)("DESCRIPTION") & ""))
-                lvTypes.Items.Add(itm)
-                If itm.Text.ToUpper = (strSelect & "").ToUpper Then itmDefault = itm
-            Next
-            lvTypes.EndUpdate()
-            If itmDefault IsNot Nothing Then
-                itmDefault.Selected = True
-                itmDefault.Focused = True
-                itmDefault.EnsureVisible()
-            End If
+            CommonFunctions.SelectListItem(lvTypes, CommonFunctions.FillDataTypeList(lvTypes, oVDS(VDSTableIdentifier.EN_DataTypes), strSelect))
             Return True
         Catch ex As Exception
             LastError = ex.Message
@@ -64,7 +49,7 @@ Friend Class frmManageDataTypes
     End Function
 
     Private Function SelectedType() As String
-        Dim itm As ListViewItem = SelectedItem()
+        Dim itm As ListViewItem = CommonFunctions.SelectedListItem(lvTypes)
         If itm Is Nothing Then Return ""
         Return itm.Text
     End Function
@@ -145,16 +130,5 @@ Friend Class frmManageDataTypes
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         DialogResult = Windows.Forms.DialogResult.OK
     End Sub
-
-    ''' <summary>
-    ''' The selected entry or Nothing. Reads Items, since Mono leaves SelectedItems empty until the
-    ''' list has a window handle.
-    ''' </summary>
-    Private Function SelectedItem() As ListViewItem
-        For Each itm As ListViewItem In lvTypes.Items
-            If itm.Selected Then Return itm
-        Next
-        Return Nothing
-    End Function
 
 End Class

@@ -54,25 +54,7 @@ Friend Class frmManageVendors
                 LastError = oVDS.LastError
                 Return False
             End If
-            Dim dv As New DataView(oVDS.HL7VendorsTable)
-            dv.Sort = "Vendor, Version"
-            Dim itmDefault As ListViewItem = Nothing
-            lvVendors.BeginUpdate()
-            For i As Integer = 0 To dv.Count - 1
-                Dim itm As New ListViewItem(CStr(dv(i)("Vendor") & ""))
-                itm.SubItems.Add(CStr(dv(i)("Version") & ""))
-                itm.SubItems.Add(CStr(dv(i)("Description") & ""))
-                itm.Tag = CStr(dv(i)("ItemGUID") & "")
-                lvVendors.Items.Add(itm)
-                If CStr(itm.Tag).ToUpper = (strSelectID & "").ToUpper Then itmDefault = itm
-            Next
-            lvVendors.EndUpdate()
-            If itmDefault Is Nothing AndAlso lvVendors.Items.Count > 0 Then itmDefault = lvVendors.Items(0)
-            If itmDefault IsNot Nothing Then
-                itmDefault.Selected = True
-                itmDefault.Focused = True
-                itmDefault.EnsureVisible()
-            End If
+            CommonFunctions.SelectListItem(lvVendors, CommonFunctions.FillVendorList(lvVendors, oVDS.HL7VendorsTable, strSelectID), True)
             Return True
         Catch ex As Exception
             LastError = ex.Message
@@ -84,7 +66,7 @@ Friend Class frmManageVendors
     ''' The selected list entry, or Nothing after telling the user to choose one.
     ''' </summary>
     Private Function SelectedVendor() As ListViewItem
-        Dim itm As ListViewItem = SelectedItem()
+        Dim itm As ListViewItem = CommonFunctions.SelectedListItem(lvVendors)
         If itm Is Nothing Then MessageBox.Show("Please choose a vendor.", "Vendors")
         Return itm
     End Function
@@ -242,16 +224,5 @@ Friend Class frmManageVendors
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         DialogResult = Windows.Forms.DialogResult.OK
     End Sub
-
-    ''' <summary>
-    ''' The selected entry or Nothing. Reads Items, since Mono leaves SelectedItems empty until the
-    ''' list has a window handle.
-    ''' </summary>
-    Private Function SelectedItem() As ListViewItem
-        For Each itm As ListViewItem In lvVendors.Items
-            If itm.Selected Then Return itm
-        Next
-        Return Nothing
-    End Function
 
 End Class
