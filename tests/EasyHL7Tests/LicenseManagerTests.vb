@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The License Manager's main window against the stand-in licence service: each job runs through
-''' frmMain, its modal dialogs answered by LicenseManagerDialogs. The password is changed on
+''' frmMain, its modal dialogs answered by FormScript. The password is changed on
 ''' "sample" only; the other tests use "demo".
 ''' </summary>
 Public Class LicenseManagerTests
@@ -44,7 +44,7 @@ Public Class LicenseManagerTests
     Public Sub WrongPasswordShowsTheServiceExceptionReport()
         Dim fMain As HL7LicenseManager.frmMain = ShowMainWindow()
         Try
-            Dim d As LicenseManagerDialogs = New LicenseManagerDialogs().Expect(REPORT)
+            Dim d As FormScript = New FormScript().Then(REPORT)
             Assert.False(LogOn(fMain, "demo", "wrong", d))
             Assert.Contains("Invalid Logon ID or Password", d.ShownText())
             Assert.Contains("1002", d.ShownText())
@@ -61,15 +61,15 @@ Public Class LicenseManagerTests
         Dim fMain As HL7LicenseManager.frmMain = ShowMainWindow()
         Try
             Assert.True(LogOn(fMain, "sample", "sample456"), fMain.lblStatus.Text)
-            Drive(New LicenseManagerDialogs().
-                  Expect("frmChooseUpdateType", Sub(f) CType(f, HL7LicenseManager.frmChooseUpdateType).Button2.PerformClick()).
-                  Expect("Change Password", Sub(f) LicenseManagerDialogs.FillPrompt(f, "sample789")),
+            Drive(New FormScript().
+                  Then("frmChooseUpdateType", Sub(f) CType(f, HL7LicenseManager.frmChooseUpdateType).Button2.PerformClick()).
+                  Then("Change Password", Sub(f) FormScript.FillPrompt(f, "sample789")),
                   Sub() fMain.DoUpdateAccount())
             Assert.Equal("Your password has been changed.", fMain.lblStatus.Text)
             Assert.Equal("sample789", ServerAccount("sample")("Password"))
 
             Assert.True(LogOn(fMain, "sample", "sample789"), fMain.lblStatus.Text)
-            Dim d As LicenseManagerDialogs = New LicenseManagerDialogs().Expect(REPORT)
+            Dim d As FormScript = New FormScript().Then(REPORT)
             Assert.False(LogOn(fMain, "sample", "sample456", d))
             Assert.Contains("Invalid Logon ID or Password", d.ShownText())
         Finally
@@ -85,12 +85,12 @@ Public Class LicenseManagerTests
             Assert.True(LogOn(fMain, "demo", "demo123"), fMain.lblStatus.Text)
             Dim strPrefilled() As String = Nothing
             Dim strPhone As String = "555-" & Guid.NewGuid().ToString("N").Substring(0, 4)
-            Drive(New LicenseManagerDialogs().
-                  Expect("frmChooseUpdateType", Sub(f) CType(f, HL7LicenseManager.frmChooseUpdateType).Button1.PerformClick()).
-                  Expect("Update Account Information",
+            Drive(New FormScript().
+                  Then("frmChooseUpdateType", Sub(f) CType(f, HL7LicenseManager.frmChooseUpdateType).Button1.PerformClick()).
+                  Then("Update Account Information",
                          Sub(f)
                              strPrefilled = f.Controls.OfType(Of TextBox)().Select(Function(t) t.Text).ToArray()
-                             LicenseManagerDialogs.FillPrompt(f, strPrefilled(0), "Dana Changed", "9 New Street", strPhone, "dana@new.example")
+                             FormScript.FillPrompt(f, strPrefilled(0), "Dana Changed", "9 New Street", strPhone, "dana@new.example")
                          End Sub),
                   Sub() fMain.DoUpdateAccount())
             Assert.Equal(New String() {CStr(rowBefore("CompanyName")), CStr(rowBefore("ContactName")), CStr(rowBefore("ContactAddress")),
@@ -115,7 +115,7 @@ Public Class LicenseManagerTests
         Try
             Assert.True(LogOn(fMain, "demo", "demo123"), fMain.lblStatus.Text)
             Dim strSubject As String = "Question " & Guid.NewGuid().ToString("N")
-            Drive(New LicenseManagerDialogs().Expect("E-mail Customer Service", Sub(f) LicenseManagerDialogs.FillPrompt(f, strSubject, "Where is my key?")),
+            Drive(New FormScript().Then("E-mail Customer Service", Sub(f) FormScript.FillPrompt(f, strSubject, "Where is my key?")),
                   Sub() fMain.btnEmailNCS.PerformClick())
             Assert.Equal("Your message has been sent.", fMain.lblStatus.Text)
             Dim rowsMail() As DataRow = ServerTable("MAIL").Select("Subject = '" & strSubject & "'")
@@ -135,13 +135,13 @@ Public Class LicenseManagerTests
             Dim intReminders As Integer = ServerTable("MAIL").Select("CustomerID = 'demo' AND Action = 'FORGOTPASSWORD'").Length
             Dim blnDone As Boolean
             fMain.txtLogonID.Text = "demo"
-            Drive(New LicenseManagerDialogs(), Sub() blnDone = fMain.ForgotPassword())
+            Drive(New FormScript(), Sub() blnDone = fMain.ForgotPassword())
             Assert.True(blnDone)
             Assert.Equal("Your password has been sent to the e-mail address on file.", fMain.lblStatus.Text)
             Assert.Equal(intReminders + 1, ServerTable("MAIL").Select("CustomerID = 'demo' AND Action = 'FORGOTPASSWORD'").Length)
 
             fMain.txtLogonID.Text = "nobody"
-            Dim d As LicenseManagerDialogs = New LicenseManagerDialogs().Expect(REPORT)
+            Dim d As FormScript = New FormScript().Then(REPORT)
             Drive(d, Sub() blnDone = fMain.ForgotPassword())
             Assert.False(blnDone)
             Assert.Contains("Invalid Logon ID or Password", d.ShownText())
@@ -158,24 +158,24 @@ Public Class LicenseManagerTests
             Dim strFile As String = Path.Combine(NewFolder("request"), "request.txt")
             File.WriteAllText(strFile, RequestText())
             Dim blnDone As Boolean
-            Drive(New LicenseManagerDialogs(), Sub() blnDone = fMain.LoadRequestFromFile(strFile))
+            Drive(New FormScript(), Sub() blnDone = fMain.LoadRequestFromFile(strFile))
             Assert.True(blnDone, fMain.lblStatus.Text)
             Assert.Contains("For Computer: TESTPC", fMain.rtbRequestReport.Text)
             Assert.Contains("Customer ID: demo", fMain.rtbRequestReport.Text)
             Assert.Contains("Licenses Available to Activate: 1", fMain.rtbRequestReport.Text)
             Assert.True(fMain.btnActivate.Enabled)
 
-            Dim d As LicenseManagerDialogs = New LicenseManagerDialogs().Expect(REPORT)
+            Dim d As FormScript = New FormScript().Then(REPORT)
             Drive(d, Sub() blnDone = fMain.ActivateRequest("LICENSEACTIVATION"))
             Assert.False(blnDone)
             Assert.Contains("Activation refused", d.ShownText())
 
             ' The same request from the clipboard; a file that holds no request is refused.
             Clipboard.SetText(File.ReadAllText(strFile))
-            Drive(New LicenseManagerDialogs(), Sub() blnDone = fMain.LoadRequestFromClipboard())
+            Drive(New FormScript(), Sub() blnDone = fMain.LoadRequestFromClipboard())
             Assert.True(blnDone, fMain.lblStatus.Text)
             File.WriteAllText(strFile, "no request")
-            Drive(New LicenseManagerDialogs(), Sub() blnDone = fMain.LoadRequestFromFile(strFile))
+            Drive(New FormScript(), Sub() blnDone = fMain.LoadRequestFromFile(strFile))
             Assert.False(blnDone)
             Assert.Equal("Invalid Activate Request XML file", fMain.lblStatus.Text)
             Assert.False(fMain.btnActivate.Enabled)
@@ -192,7 +192,7 @@ Public Class LicenseManagerTests
             Assert.False(fMain.btnRetrieveKey.Enabled)
             fMain.lvKeys.Items(0).Selected = True
             Assert.True(fMain.btnRetrieveKey.Enabled)
-            Dim d As LicenseManagerDialogs = New LicenseManagerDialogs().Expect(REPORT)
+            Dim d As FormScript = New FormScript().Then(REPORT)
             Drive(d, Sub() fMain.btnRetrieveKey.PerformClick())
             Assert.Contains("Activation refused", d.ShownText())
             Assert.Equal("", fMain.LastResultXML)
@@ -213,20 +213,20 @@ Public Class LicenseManagerTests
     End Function
 
     ' Runs a job while d answers its dialogs; fails the test on any dialog d did not expect.
-    Private Shared Sub Drive(ByVal d As LicenseManagerDialogs, ByVal aJob As Action)
+    Private Shared Sub Drive(ByVal d As FormScript, ByVal aJob As Action)
         Using d
             d.Start()
             aJob()
-            d.Finish()
+            d.AssertDone()
         End Using
     End Sub
 
     Private Shared Function LogOn(ByVal fMain As HL7LicenseManager.frmMain, ByVal strLogonID As String, ByVal strPassword As String,
-                                  Optional ByVal d As LicenseManagerDialogs = Nothing) As Boolean
+                                  Optional ByVal d As FormScript = Nothing) As Boolean
         fMain.txtLogonID.Text = strLogonID
         fMain.txtPassword.Text = strPassword
         Dim blnDone As Boolean
-        Drive(If(d, New LicenseManagerDialogs()), Sub() blnDone = fMain.DoLogOn())
+        Drive(If(d, New FormScript()), Sub() blnDone = fMain.DoLogOn())
         Return blnDone
     End Function
 

@@ -69,9 +69,10 @@ Friend Module TestSupport
 End Module
 
 ''' <summary>
-''' Drives modal dialogs from a WinForms timer: each tick looks at the newest visible form and, when its type
-''' matches the next step and it is active, runs that step posted to the form. A message box no step expects is answered with
-''' its first button, logged and fails the script. Steps that fail, or a script that stalls past its time, close the dialogs.
+''' Drives modal dialogs from a WinForms timer: each tick looks at the newest visible modal form and, once it has been
+''' active for a tick, runs the next step if the step names its type or caption, posted to the form so a step may open
+''' a nested dialog. frmProcessInternetRequest is left to do its own work; any other dialog no step expects is logged,
+''' cancelled and fails the script. A failed step, or a script past its time, cancels the dialogs one by one.
 ''' </summary>
 Friend Class FormScript
     Implements IDisposable
@@ -80,56 +81,91 @@ Friend Class FormScript
     Private nStep As Integer = 0
     Private oLastTop As Form = Nothing
     Private nTopTicks As Integer = 0
-    Private blnBusy As Boolean = False
+    Private ReadOnly oBusy As New HashSet(Of Form)  ' step posted or running
+    Private ReadOnly oDone As New HashSet(Of Form)  ' stepped or cancelled
     Private dtEnd As DateTime
     Private WithEvents oTimer As New System.Windows.Forms.Timer With {.Interval = 200}
     Friend ReadOnly Log As New List(Of String)
     Friend Failed As Boolean = False
 
-    Friend Function [Then](ByVal strForm As String, ByVal oAction As Action(Of Form)) As FormScript
+    ' A step for the form of this type name or caption; no action cancels the form.
+    Friend Function [Then](ByVal strForm As String, Optional ByVal oAction As Action(Of Form) = Nothing) As FormScript
+        If oAction Is Nothing Then oAction = Sub(f) f.DialogResult = DialogResult.Cancel
         oSteps.Add(New KeyValuePair(Of String, Action(Of Form))(strForm, oAction))
         Return Me
     End Function
 
-    Friend Sub Start(Optional ByVal nSeconds As Integer = 60)
+    Friend Function [Then](Of T As Form)(ByVal oAction As Action(Of T)) As FormScript
+        Return [Then](GetType(T).Name, Sub(f) oAction(CType(f, T)))
+    End Function
+
+    Friend Function Start(Optional ByVal nSeconds As Integer = 60) As FormScript
         dtEnd = DateTime.Now.AddSeconds(nSeconds)
         oTimer.Start()
-    End Sub
+        Return Me
+    End Function
 
     Friend Sub AssertDone()
+        oTimer.Stop()
         Assert.True(Not Failed AndAlso nStep = oSteps.Count, "step " & nStep & " of " & oSteps.Count & vbLf & String.Join(vbLf, Log))
     End Sub
 
-    ' The caption and, for a message box, its text.
-    Friend Shared Function MessageText(ByVal f As Form) As String
-        Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        If fi Is Nothing Then Return f.Text
-        Return f.Text & ": " & CStr(fi.GetValue(f))
+    ' What the stepped forms showed, one a line.
+    Friend Function ShownText() As String
+        Return String.Join(vbLf, Log)
     End Function
 
-    Private Shared Function Find(Of T As Control)(ByVal c As Control, ByVal oTest As Func(Of T, Boolean)) As T
+    ' The caption and the text of a message box (a private field on Mono) or of the form's rich text boxes.
+    Friend Shared Function MessageText(ByVal f As Form) As String
+        Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim strText As String = If(fi Is Nothing, "", CStr(fi.GetValue(f))) & " " & String.Join(" ", AllControls(f).OfType(Of RichTextBox)().Select(Function(r) r.Text))
+        Return f.Text & ": " & strText.Replace(vbLf, " ").Trim()
+    End Function
+
+    ' The controls on c and, in turn, on each of them.
+    Private Shared Iterator Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
         For Each x As Control In c.Controls
-            If TypeOf x Is T AndAlso oTest(CType(x, T)) Then Return CType(x, T)
-            Dim y As T = Find(Of T)(x, oTest)
-            If y IsNot Nothing Then Return y
+            Yield x
+            For Each y As Control In AllControls(x)
+                Yield y
+            Next
         Next
-        Return Nothing
     End Function
 
     ' Presses the button captioned strText ("&" ignored) anywhere on the form.
     Friend Shared Sub Click(ByVal f As Form, ByVal strText As String)
-        Find(Of Button)(f, Function(b) b.Text.Replace("&", "") = strText).PerformClick()
+        AllControls(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = strText).PerformClick()
     End Sub
 
     ' Types the full path into a file dialog and presses its Open/Save button.
     Friend Shared Sub ChooseFile(ByVal f As Form, ByVal strPath As String)
-        Find(Of ComboBox)(f, Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = strPath
-        Find(Of Button)(f, Function(b) b.Text.Replace("&", "") = "Open" OrElse b.Text.Replace("&", "") = "Save").PerformClick()
+        AllControls(f).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = strPath
+        AllControls(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open" OrElse b.Text.Replace("&", "") = "Save").PerformClick()
     End Sub
 
+    ' Fills the prompt's text boxes in order and clicks its OK button.
+    Friend Shared Sub FillPrompt(ByVal f As Form, ByVal ParamArray strValues() As String)
+        Dim oBoxes As List(Of TextBox) = f.Controls.OfType(Of TextBox)().ToList()
+        For i As Integer = 0 To strValues.Length - 1
+            oBoxes(i).Text = strValues(i)
+        Next
+        f.AcceptButton.PerformClick()
+    End Sub
+
+    ' Selects the list entry whose first column is strText (and only that one).
+    Friend Shared Sub Pick(ByVal lv As ListView, ByVal strText As String)
+        For Each itm As ListViewItem In lv.Items
+            itm.Selected = (itm.Text = strText)
+        Next
+    End Sub
+
+    ' The first column of the selected list entry, "" when none is selected.
+    Friend Shared Function Picked(ByVal lv As ListView) As String
+        Return lv.Items.Cast(Of ListViewItem)().Where(Function(x) x.Selected).Select(Function(x) x.Text).FirstOrDefault() & ""
+    End Function
+
     Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
-        If blnBusy Then Return
-        Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible)
+        Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
         If f Is Nothing Then Return
         Dim strName As String = f.GetType().Name
         ' A step waits until its form has been active for a tick (Activated has run), or for 3 s where the window
@@ -140,25 +176,29 @@ Friend Class FormScript
         If Failed OrElse DateTime.Now > dtEnd Then
             If Not Failed Then Log.Add("stalled on " & strName & " " & MessageText(f))
             Failed = True
-            f.Close()
-        ElseIf nStep < oSteps.Count AndAlso oSteps(nStep).Key = strName Then
+            f.DialogResult = DialogResult.Cancel
+        ElseIf oBusy.Contains(f) Then
+            ' its step is still running
+        ElseIf nStep < oSteps.Count AndAlso (oSteps(nStep).Key = strName OrElse oSteps(nStep).Key = f.Text) Then
             Dim oAction As Action(Of Form) = oSteps(nStep).Value
             nStep += 1
             Log.Add(strName & " " & MessageText(f))
-            blnBusy = True
+            oBusy.Add(f)
+            oDone.Add(f)
             f.BeginInvoke(New MethodInvoker(Sub()
-                                                blnBusy = False
                                                 Try
                                                     oAction(f)
                                                 Catch ex As Exception
-                                                    Log.Add("step " & nStep & " failed: " & ex.ToString())
+                                                    Log.Add("step on " & strName & " failed: " & ex.ToString())
                                                     Failed = True
+                                                Finally
+                                                    oBusy.Remove(f)
                                                 End Try
                                             End Sub))
-        ElseIf strName = "MessageBoxForm" Then
-            Log.Add("unscripted " & MessageText(f))
+        ElseIf oDone.Add(f) AndAlso strName <> "frmProcessInternetRequest" Then  ' met first, no step expects it
+            Log.Add("unexpected " & strName & " " & MessageText(f))
             Failed = True
-            Find(Of Button)(f, Function(b) True).PerformClick()
+            f.DialogResult = DialogResult.Cancel
         End If
     End Sub
 

@@ -8,7 +8,7 @@ Public Class UIChooserTests
     Public Sub ReportsShowTheirTextUnderTheirCaption()
         Dim ui As New EasyHL7MC40_UI.UserInterfaces(OpenDefaultVendor())
         Dim lstShown As New List(Of String)
-        Using drv As New DialogDriver()
+        Using drv As New FormScript()
             Dim aClose As Action(Of EasyHL7MC40_UI.frmShowString) = Sub(f)
                                                         lstShown.Add(f.Text & "|" & f.RTFReport.Text.Trim())
                                                         f.ButtonClose.PerformClick()
@@ -16,7 +16,7 @@ Public Class UIChooserTests
             drv.Then(aClose).Then(aClose).Start()
             ui.ShowTextReport("Plain report text", "Text Title")
             ui.ShowRTFReport("{\rtf1\ansi {\b Bold} report\par}", "RTF Title")
-            drv.Finish()
+            drv.AssertDone()
         End Using
         Assert.Equal({"Text Title|Plain report text", "RTF Title|Bold report"}, lstShown)
     End Sub
@@ -27,21 +27,21 @@ Public Class UIChooserTests
         Dim ui As New EasyHL7MC40_UI.UserInterfaces(oVendor)
         Dim lstStart As New List(Of String)
         Dim oSel1, oSel2, oSel3 As EasyHL7MC40_UI.UISelection
-        Using drv As New DialogDriver()
+        Using drv As New FormScript()
             drv.Then(Of EasyHL7MC40_UI.frmChooseDataType)(Sub(f)
-                                                lstStart.Add(DialogDriver.Picked(f.lvTypes))
+                                                lstStart.Add(FormScript.Picked(f.lvTypes))
                                                 f.btnOK.PerformClick()
                                             End Sub) _
                .Then(Of EasyHL7MC40_UI.frmChooseDataType)(Sub(f)
-                                                lstStart.Add(DialogDriver.Picked(f.lvTypes))
-                                                DialogDriver.Pick(f.lvTypes, "XPN")
+                                                lstStart.Add(FormScript.Picked(f.lvTypes))
+                                                FormScript.Pick(f.lvTypes, "XPN")
                                                 f.btnOK.PerformClick()
                                             End Sub) _
                .Then(Of EasyHL7MC40_UI.frmChooseDataType)(Sub(f) f.btnCancel.PerformClick()).Start()
             oSel1 = ui.ChooseHL7DataType(oVendor, "CE")
             oSel2 = ui.ChooseHL7DataType("st")
             oSel3 = ui.ChooseHL7DataType(oVendor, "CE")
-            drv.Finish()
+            drv.AssertDone()
         End Using
         Assert.Equal({"CE", "ST"}, lstStart)
         Assert.Equal(DialogResult.OK, oSel1.HL7DialogResult)
@@ -60,19 +60,19 @@ Public Class UIChooserTests
         ui.VendorAccess.AllowEditFull = True
         Dim lstStart As New List(Of String)
         Dim oSel, oCancelled As EasyHL7MC40_UI.UISelection
-        Using drv As New DialogDriver()
+        Using drv As New FormScript()
             drv.Then(Of EasyHL7MC40_UI.frmChooseTable)(Sub(f)
-                                             lstStart.Add(DialogDriver.Picked(f.lvTables) & "/" & f.btnAdd.Visible)
-                                             DialogDriver.Pick(f.lvTables, "1")
+                                             lstStart.Add(FormScript.Picked(f.lvTables) & "/" & f.btnAdd.Visible)
+                                             FormScript.Pick(f.lvTables, "1")
                                              f.btnOK.PerformClick()
                                          End Sub) _
                .Then(Of EasyHL7MC40_UI.frmChooseTable)(Sub(f)
-                                             lstStart.Add(DialogDriver.Picked(f.lvTables) & "/" & f.btnAdd.Visible)
+                                             lstStart.Add(FormScript.Picked(f.lvTables) & "/" & f.btnAdd.Visible)
                                              f.btnCancel.PerformClick()
                                          End Sub).Start()
             oSel = ui.ChooseHL7Table(oVendor, 2)
             oCancelled = ui.ChooseHL7Table(oVendor)
-            drv.Finish()
+            drv.AssertDone()
         End Using
         Assert.Equal({"2/False", "0/False"}, lstStart)
         Assert.Equal(DialogResult.OK, oSel.HL7DialogResult)
@@ -96,12 +96,12 @@ Public Class UIChooserTests
                                      f.btnOK.PerformClick()
                                  End Sub
         Dim oByID, oByPath, oByVendor As EasyHL7MC40_UI.UISelection
-        Using drv As New DialogDriver()
+        Using drv As New FormScript()
             drv.Then(aChoose("2.4")).Then(aChoose("2.6")).Then(aChoose("2.5")).Start()
             oByID = ui.ChooseVendor(strPath, oVDS.GetVendorID("Default", "2.3"))
             oByPath = ui.ChooseVendor(strPath)
             oByVendor = ui.ChooseVendor(oVendor)
-            drv.Finish()
+            drv.AssertDone()
         End Using
         Assert.Equal({"True/2.3", "True/", "True/2.5"}, lstStart)
         Assert.Equal({"Default", "2.4", oVDS.GetVendorID("Default", "2.4"), strPath},
@@ -117,7 +117,7 @@ Public Class UIChooserTests
         Dim strNew As String = NewFolder("newvendors")
         Dim lstSeen As New List(Of String)
         Dim iResults As New List(Of DialogResult)
-        Using drv As New DialogDriver()
+        Using drv As New FormScript()
             drv.Then(Of EasyHL7MC40_UI.frmInstallVendors)(Sub(f)
                                                 lstSeen.Add(f.btnBrowse.Enabled & "/" & (f.txtPath.Text = oVendor.VendorPath) & "/" & f.lvVendors.Items.Count)
                                                 Assert.True(f.LoadVendorFolder(strNew), f.LastError)
@@ -134,7 +134,7 @@ Public Class UIChooserTests
             iResults.Add(ui.ShowVendorPathSelection())
             Dim strError As String = ui.LastError
             iResults.Add(ui.ShowVendorPathSelection())
-            drv.Finish()
+            drv.AssertDone()
             Assert.Equal("Error processing vendorpath selection!", strError)
         End Using
         Assert.Equal(New DialogResult() {DialogResult.OK, DialogResult.Retry, DialogResult.Cancel}, iResults.ToArray())

@@ -11,9 +11,9 @@ Public Class UIManagerTests
         Dim ui As New EasyHL7MC40_UI.UserInterfaces(oVendor)
         Dim lstSeen As New List(Of String)
         Dim iResult As DialogResult
-        Using drv As New DialogDriver()
+        Using drv As New FormScript()
             drv.Then(Of EasyHL7MC40_UI.frmManageDataTypes)(Sub(f)
-                                                                lstSeen.Add(DialogDriver.Picked(f.lvTypes))
+                                                                lstSeen.Add(FormScript.Picked(f.lvTypes))
                                                                 f.btnAdd.PerformClick()
                                                             End Sub) _
                .Then(Of EasyHL7MC40_UI.frmAddEditDataType)(Sub(f)
@@ -24,7 +24,7 @@ Public Class UIManagerTests
                                                                 f.BtnSave.PerformClick()
                                                             End Sub) _
                .Then(Of EasyHL7MC40_UI.frmManageDataTypes)(Sub(f)
-                                                                lstSeen.Add(DialogDriver.Picked(f.lvTypes) & "=" & TypeInFile(strFile, "ZZT"))
+                                                                lstSeen.Add(FormScript.Picked(f.lvTypes) & "=" & TypeInFile(strFile, "ZZT"))
                                                                 f.btnEdit.PerformClick()
                                                             End Sub) _
                .Then(Of EasyHL7MC40_UI.frmAddEditDataType)(Sub(f)
@@ -40,7 +40,7 @@ Public Class UIManagerTests
                                                                 f.btnClose.PerformClick()
                                                             End Sub).Start()
             iResult = ui.ManageHL7DataTypes("st")
-            drv.Finish()
+            drv.AssertDone()
         End Using
         Assert.Equal(DialogResult.OK, iResult)
         Assert.True(ui.UpdatesWereMade)
@@ -69,9 +69,9 @@ Public Class UIManagerTests
         ui.VendorAccess.AllowEditFull = True
         Dim lstSeen As New List(Of String)
         Dim oSel As EasyHL7MC40_UI.UISelection
-        Using drv As New DialogDriver()
+        Using drv As New FormScript()
             drv.Then(Of EasyHL7MC40_UI.frmChooseTable)(Sub(f)
-                                                            lstSeen.Add(DialogDriver.Picked(f.lvTables) & "/" & f.btnAdd.Visible)
+                                                            lstSeen.Add(FormScript.Picked(f.lvTables) & "/" & f.btnAdd.Visible)
                                                             f.btnAdd.PerformClick()
                                                         End Sub) _
                .Then(Of EasyHL7MC40_UI.frmAddEditTable)(Sub(f)
@@ -82,8 +82,8 @@ Public Class UIManagerTests
                                                              f.BtnSave.PerformClick()
                                                          End Sub) _
                .Then(Of EasyHL7MC40_UI.frmChooseTable)(Sub(f)
-                                                            lstSeen.Add(DialogDriver.Picked(f.lvTables) & "/" & f.lvTables.Items.Cast(Of ListViewItem)().First(Function(x) x.Selected).SubItems(1).Text)
-                                                            DialogDriver.Pick(f.lvTables, "1")
+                                                            lstSeen.Add(FormScript.Picked(f.lvTables) & "/" & f.lvTables.Items.Cast(Of ListViewItem)().First(Function(x) x.Selected).SubItems(1).Text)
+                                                            FormScript.Pick(f.lvTables, "1")
                                                             f.btnEdit.PerformClick()
                                                         End Sub) _
                .Then(Of EasyHL7MC40_UI.frmAddEditTable)(Sub(f)
@@ -95,11 +95,11 @@ Public Class UIManagerTests
                                                              f.BtnSave.PerformClick()
                                                          End Sub) _
                .Then(Of EasyHL7MC40_UI.frmChooseTable)(Sub(f)
-                                                            lstSeen.Add(DialogDriver.Picked(f.lvTables))
+                                                            lstSeen.Add(FormScript.Picked(f.lvTables))
                                                             f.btnOK.PerformClick()
                                                         End Sub).Start()
             oSel = ui.ManageHL7Tables(oVendor)
-            drv.Finish()
+            drv.AssertDone()
         End Using
         Assert.Equal(DialogResult.OK, oSel.HL7DialogResult)
         Assert.Equal({"1", "Administrative Sex"}, {oSel("TABLEID"), oSel("TABLENAME")})
