@@ -97,9 +97,7 @@ Public Class HL7Vendor
             Return VDS.VendorPath & ""
         End Get
         Set(ByVal value As String)
-            SyncLock collBlanks
-                collBlanks.Clear()
-            End SyncLock
+            ClearBlanks()
             VDS.VendorPath = value & ""
             blnLicenseRead = False
         End Set
@@ -107,18 +105,14 @@ Public Class HL7Vendor
 
     Public Function OpenVendor(ByVal strVendorID As String) As Boolean
         SetError("")
-        SyncLock collBlanks
-            collBlanks.Clear()
-        End SyncLock
+        ClearBlanks()
         OpenVendor = VDS.OpenVendorByID(strVendorID)
         If Not OpenVendor Then SetError(VDS.LastError)
     End Function
 
     Public Function OpenVendor(ByVal strVendorName As String, ByVal strVendorVersion As String) As Boolean
         SetError("")
-        SyncLock collBlanks
-            collBlanks.Clear()
-        End SyncLock
+        ClearBlanks()
         OpenVendor = VDS.OpenVendor(strVendorName, strVendorVersion)
         If Not OpenVendor Then SetError(VDS.LastError)
     End Function
@@ -299,10 +293,14 @@ Public Class HL7Vendor
         End SyncLock
     End Function
 
-    Friend Sub ClearCachedSegments()
+    Private Sub ClearBlanks()
         SyncLock collBlanks
             collBlanks.Clear()
         End SyncLock
+    End Sub
+
+    Friend Sub ClearCachedSegments()
+        ClearBlanks()
         VDS.ClearCachedXMLSegments()
     End Sub
 
@@ -560,8 +558,7 @@ Public Class HL7Vendor
 
     Public ReadOnly Property NeedsNagScreen() As Boolean
         Get
-            ReadLicense()
-            Return LIC.IsDemo
+            Return IsDemo
         End Get
     End Property
 
