@@ -526,6 +526,7 @@ Public Class EasyHL7LogFile
                     _ParentController.Utilities.BlockAndWaitFor(100)
                 End If
             End While
+            _Cancelled = False
 
             ' After an abort, the remaining entries are written through ForceFlush rather than
             ' FlushLogQueueToDisk.
@@ -578,7 +579,6 @@ Public Class EasyHL7LogFile
             Dim nCount As Integer = 0
             ' Closing first makes the first WriteLogEntry reopen the file.
             ClearFSObjects()
-            _Cancelled = False
 
             For nCount = 0 To oList.Count - 1
                 WriteLogEntry(oList(nCount))

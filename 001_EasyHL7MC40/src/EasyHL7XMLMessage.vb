@@ -1031,7 +1031,7 @@ Public Class EasyHL7XMLMessage
                     End If
 
                 Else
-                    oElement = myRT.InsertBefore(MyNewObj.GetRootElement, oSegment.NextSibling)
+                    oElement = myRT.InsertBefore(myRT.OwnerDocument.ImportNode(MyNewObj.GetRootElement, True), oSegment.NextSibling)
 
                     MyNewObj = Nothing
 
@@ -1114,7 +1114,7 @@ Public Class EasyHL7XMLMessage
                     Return .XMLAddNode(myRT, oSegment.OuterXml)
                 Else
                     MyNewObj.OpenFromString(oSegment.OuterXml)
-                    Return myRT.InsertBefore(MyNewObj.GetRootElement, oSegmentRef.NextSibling)
+                    Return myRT.InsertBefore(myRT.OwnerDocument.ImportNode(MyNewObj.GetRootElement, True), oSegmentRef.NextSibling)
                 End If
             End With
         Catch ex As Exception
@@ -1205,7 +1205,7 @@ Public Class EasyHL7XMLMessage
                 Exit Function
             End If
             MyNewObj.OpenFromString(oSegment.OuterXml)
-            Return myRT.InsertBefore(MyNewObj.GetRootElement, oSegmentRef)
+            Return myRT.InsertBefore(myRT.OwnerDocument.ImportNode(MyNewObj.GetRootElement, True), oSegmentRef)
 
         Catch ex As Exception
             SetError(ex.Message)
@@ -1279,7 +1279,7 @@ Public Class EasyHL7XMLMessage
                 Dim MyNewObj As New MC40XML
 
                 MyNewObj.OpenFromString(sSegDef)
-                oElement = myRT.InsertBefore(MyNewObj.GetRootElement, oSegment)
+                oElement = myRT.InsertBefore(myRT.OwnerDocument.ImportNode(MyNewObj.GetRootElement, True), oSegment)
                 MyNewObj = Nothing
                 If bIncludeDefaults Then
                     Dim oSegments As XmlNodeList

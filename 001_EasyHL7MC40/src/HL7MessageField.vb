@@ -438,15 +438,6 @@ Public Class HL7MessageField
 	''' field, repetitions included. A non-empty ProtectedValue replaces the field's value, and
 	''' nothing is returned until InitObject has run.
 	''' </summary>
-	Public Property Component(Optional ByVal nComponent As Long = 1) As String
-		Get
-			Return Value(nComponent)
-		End Get
-		Set(ByVal value As String)
-			Me.Value(nComponent) = value
-		End Set
-	End Property
-
 	Public Property Value(Optional ByVal nComponent As Long = 1) As String
 		Get
 			Dim sV As String = ""
@@ -610,6 +601,15 @@ Public Class HL7MessageField
 
 		End Set
 
+	End Property
+
+	Public Property Component(Optional ByVal nComponent As Long = 1) As String
+		Get
+			Return Value(nComponent)
+		End Get
+		Set(ByVal value As String)
+			Me.Value(nComponent) = value
+		End Set
 	End Property
 
 	''' <summary>

@@ -68,18 +68,31 @@ Friend Class cEHL7_HTTP
         End Try
     End Function
 
-    ' The service answers SQL posts only with a refusal or an error: a recordset is never returned.
+    ' A reply that is not a refusal is the service's answer: for PostSQL the rows, in the form
+    ' that Recordset.Save writes.
     Public Function PostSQL(ByVal strSQL As String, ByRef rs As ADODB.Recordset, ByVal strCaption As String) As Boolean
-        Return PostSQLText("POSTSQL", strSQL, strCaption)
+        Dim strReply As String = PostSQLText("POSTSQL", strSQL, strCaption)
+        If Len(m_sLastError) > 0 Then Return False
+        Dim strFile As String = Path.GetTempFileName()
+        Try
+            File.WriteAllText(strFile, strReply)
+            rs = New ADODB.Recordset
+            rs.Open(strFile)
+            Return True
+        Catch ex As Exception
+            m_sLastError = ex.Message
+            Return False
+        Finally
+            File.Delete(strFile)
+        End Try
     End Function
 
     Public Function PostExecSQL(ByVal strSQL As String, ByVal strCaption As String) As Boolean
-        Return PostSQLText("POSTEXECSQL", strSQL, strCaption)
+        PostSQLText("POSTEXECSQL", strSQL, strCaption)
+        Return Len(m_sLastError) = 0
     End Function
 
-    Private Function PostSQLText(ByVal strAction As String, ByVal strSQL As String, ByVal strCaption As String) As Boolean
-        Dim strReply As String = Post(MyActionURL & strAction, "<SQL>" & System.Security.SecurityElement.Escape(strSQL) & "</SQL>", strCaption)
-        If Len(strReply) > 0 Then m_sLastError = "Unexpected reply from the server."
-        Return False
+    Private Function PostSQLText(ByVal strAction As String, ByVal strSQL As String, ByVal strCaption As String) As String
+        Return Post(MyActionURL & strAction, "<SQL>" & System.Security.SecurityElement.Escape(strSQL) & "</SQL>", strCaption)
     End Function
 End Class

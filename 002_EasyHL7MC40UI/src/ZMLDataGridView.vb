@@ -16,8 +16,8 @@ Friend Class ZMLDataGridView
     Private MyVendorDS As New EHVendorDataClass
     Private MyVendorDSShadowVendorsTbl As New DataTable
     Private MyVendorDSShowDataSet As New DataSet
-    Private MyTableIdentifier As modInternalUseOnly.VDSTableIdentifier =
-        modInternalUseOnly.VDSTableIdentifier.EN_AllVendors
+    Private MyTableIdentifier As EasyHL7MC40.VDSTableIdentifier =
+        EasyHL7MC40.VDSTableIdentifier.EN_AllVendors
     Private MyDisplayIndexes As New SortedList ' displayindexes take precedence until user or program changes them
     Private _IsDirty As Boolean
     Private sKeyField As String = "ItemGUID"
@@ -53,11 +53,11 @@ Friend Class ZMLDataGridView
     ''' </summary>
     ''' <value>an enumerator</value>
     ''' <returns>enumerator</returns>
-    Public Property MyTableID As modInternalUseOnly.VDSTableIdentifier
+    Public Property MyTableID As EasyHL7MC40.VDSTableIdentifier
         Get
             Return MyTableIdentifier
         End Get
-        Set(value As modInternalUseOnly.VDSTableIdentifier)
+        Set(value As EasyHL7MC40.VDSTableIdentifier)
             MyTableIdentifier = value
         End Set
     End Property
@@ -310,7 +310,7 @@ Friend Class ZMLDataGridView
             Dim dt As DataTable = Me.DataSource.Copy
             dt.DefaultView.RowFilter = "" ' always save all rows
             Select Case MyTableID
-                Case modInternalUseOnly.VDSTableIdentifier.EN_AllVendors
+                Case EasyHL7MC40.VDSTableIdentifier.EN_AllVendors
                     Dim dtsl As New DataSet
                     ' The DataSet name becomes the root element of the written XML.
                     dtsl.DataSetName = "EASYHL7VENDORS"

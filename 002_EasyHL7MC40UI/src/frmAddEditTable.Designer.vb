@@ -418,7 +418,7 @@ Partial Class frmAddEditTable
         Me.DG1.LastError = "No vendor is open"
         Me.DG1.Location = New System.Drawing.Point(32, 11)
         Me.DG1.MultiSelect = False
-        Me.DG1.MyTableID = modInternalUseOnly.VDSTableIdentifier.EN_AllVendors
+        Me.DG1.MyTableID = EasyHL7MC40.VDSTableIdentifier.EN_AllVendors
         Me.DG1.Name = "DG1"
         Me.DG1.ReadOnly = True
         Me.DG1.Size = New System.Drawing.Size(336, 121)

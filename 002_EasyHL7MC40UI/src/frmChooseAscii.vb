@@ -54,8 +54,8 @@ Friend Class frmChooseAscii
             Dim strDisplay As String = ""
             ' Both ends inclusive, 256 nodes. Each Tag holds the hex code that OK returns.
             For i = 0 To 255
-                strDisplay = modInternalUseOnly.ToHexStr(i.ToString) & " - Ascii(" & i.ToString & ")"
-                TVFrom.Nodes.Add(strDisplay).Tag = modInternalUseOnly.ToHexStr(i.ToString)
+                strDisplay = EasyHL7MC40.modInternalUseOnly.ToHexStr(i.ToString) & " - Ascii(" & i.ToString & ")"
+                TVFrom.Nodes.Add(strDisplay).Tag = EasyHL7MC40.modInternalUseOnly.ToHexStr(i.ToString)
             Next
 
             If strAscii.Length > 0 Then
@@ -66,7 +66,7 @@ Friend Class frmChooseAscii
                     ' ToHexStr, so the node reads like the "code - Ascii(n)" form used in TVFrom.
                     strItems(i) = modInternalUseOnly.FromHexStr(strItems(i).Trim)
                     strDisplay = " - Ascii(" & Asc(strItems(i)) & ")"
-                    strItems(i) = modInternalUseOnly.ToHexStr(Asc(strItems(i)))
+                    strItems(i) = EasyHL7MC40.modInternalUseOnly.ToHexStr(Asc(strItems(i)))
                     strCode = strItems(i)
                     strDisplay = strItems(i) & strDisplay
                     TVTo.Nodes.Add(strDisplay).Tag = strCode

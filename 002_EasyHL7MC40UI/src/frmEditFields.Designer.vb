@@ -272,7 +272,7 @@ Partial Class frmEditFields
         Me.DG1.LastError = "No vendor is open"
         Me.DG1.Location = New System.Drawing.Point(8, 6)
         Me.DG1.MultiSelect = False
-        Me.DG1.MyTableID = EasyHL7MC40_UI.VDSTableIdentifier.EN_AllVendors
+        Me.DG1.MyTableID = EasyHL7MC40.VDSTableIdentifier.EN_AllVendors
         Me.DG1.Name = "DG1"
         Me.DG1.ReadOnly = True
         Me.DG1.RowHeadersWidth = 33

@@ -98,7 +98,7 @@ Friend Class frmEditFields
                 .AllowUserToAddRows = False
                 .VendorPath = strVendorPath
                 .OpenVendor(strVendorName, strVendorVersion)
-                .MyTableID = Global.EasyHL7MC40_UI.VDSTableIdentifier.EN_Fields
+                .MyTableID = Global.EasyHL7MC40.VDSTableIdentifier.EN_Fields
                 .SetDataSource(sWC, "FieldNumber")
                 .Sort(.Columns("FIELDNUMBER"), System.ComponentModel.ListSortDirection.Ascending)
                 .Dock = DockStyle.Fill

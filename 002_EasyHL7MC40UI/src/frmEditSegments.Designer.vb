@@ -247,7 +247,7 @@ Partial Class frmEditSegments
         Me.DG1.LastError = "No vendor is open"
         Me.DG1.Location = New System.Drawing.Point(0, 68)
         Me.DG1.MultiSelect = False
-        Me.DG1.MyTableID = modInternalUseOnly.VDSTableIdentifier.EN_AllVendors
+        Me.DG1.MyTableID = EasyHL7MC40.VDSTableIdentifier.EN_AllVendors
         Me.DG1.Name = "DG1"
         Me.DG1.RowHeadersWidth = 33
         Me.DG1.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing

@@ -1,37 +1,6 @@
 Friend Module modInternalUseOnly
 
-    ' Same values as the library's own table identifiers; passed into EHVendorDataClass.ShadowTable/Item.
-    Friend Enum VDSTableIdentifier
-        EN_AllVendors = 0
-        EN_Segments = 1
-        EN_Fields = 2
-        EN_DataTypes = 3
-        EN_TableNames = 4
-        EN_TableDetails = 5
-        EN_ComponentDataTypes = 6
-        EN_MsgTypes = 7
-    End Enum
-
-    Friend Function ActivationKey() As Double
-        Dim dbl As Double
-
-        dbl = DateDiff("s", DateTime.Now, CDate("2001-09-11 08:45:00"))
-
-        If dbl < 0 Then 'absolute dbl
-            dbl = dbl * -1
-        End If
-
-        ActivationKey = dbl
-
-    End Function
-
-    Friend Function ToHexStr(ByVal pv_sDecimal As String) As String
-        Try
-            Return "0x" & CByte(CLng(pv_sDecimal)).ToString("X2")
-        Catch ex As Exception
-            Return ""
-        End Try
-    End Function
+    ' The table identifiers, ActivationKey and ToHexStr are the library's own (InternalsVisibleTo).
 
     Friend Function FromHexStr(ByVal pv_sHexCHR As String) As String
         Dim sHexVal As String = ""

@@ -27,6 +27,7 @@ Public Class frmProcessInternetRequest
                 Me.MouseON()
 
                 Me.StepLabel(0)
+                If Me.DialogResult = DialogResult.Cancel Then Me.MouseOff() : Exit Sub
 
                 Dim oLicMgr As New clsLicenseManager
 
@@ -50,6 +51,7 @@ Public Class frmProcessInternetRequest
                 ' Step index 1 follows a successful URL lookup; StepLabel repaints before the next
                 ' blocking call.
                 Me.StepLabel(1)
+                If Me.DialogResult = DialogResult.Cancel Then Me.MouseOff() : Exit Sub
                 Me.MouseOff()
 
                 Select Case Me.URLACTION
@@ -71,6 +73,7 @@ Public Class frmProcessInternetRequest
                         'Web Service responded and customer data was pulled successfully 
 
                         Me.StepLabel(2)
+                        If Me.DialogResult = DialogResult.Cancel Then Exit Sub
                         MyLicenseManager.CustomerDataSet = oLicMgr.CustomerDataSet.Copy
                         MyLicenseManager.ReLoadCustomerInfoFromDataSet()
                         Me.DialogResult = DialogResult.OK

@@ -30,6 +30,7 @@ Module ReadMessage
             Dim oSegment As HL7MessageSegment = oMessage.GetSegmentByIDX(i)
             Console.WriteLine(oSegment.SegmentName & " - " & oSegment.Description)
             For n As Long = 1 To oSegment.FieldCount
+                If oSegment.Field(n) Is Nothing Then Continue For
                 Dim strValue As String = oSegment.Field(n).Value(0)
                 If strValue.Length > 0 Then Console.WriteLine("  " & oSegment.SegmentName & "-" & n & ": " & strValue)
             Next

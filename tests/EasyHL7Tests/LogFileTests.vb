@@ -51,6 +51,17 @@ Public Class LogFileTests
     End Sub
 
     <Fact>
+    Public Sub WritesDirectlyAndTestsItsSettingsAfterAStop()
+        Dim oLog As EasyHL7LogFile = OpenDefaultVendor().NewLogFile()
+        Dim strFolder As String = NewFolder("log")
+        oLog.LogFolder = strFolder
+        Assert.True(oLog.StartLogging(), oLog.LastError)
+        Assert.True(oLog.StopLogging(), oLog.LastError)
+        Assert.True(oLog.TestLogFileSettings(), oLog.LastError)
+        Assert.True(oLog.WriteALogEntry(New EasyHL7LogFile.LogEntry With {.LogItem = "direct", .sFileName = strFolder & "\LogFile.log"}), oLog.LastError)
+    End Sub
+
+    <Fact>
     Public Sub LoggerRefusesItemsWhileStoppedAndBadSettings()
         Dim oLog As EasyHL7LogFile = OpenDefaultVendor().NewLogFile()
         Assert.False(oLog.AddLogItem("x"))

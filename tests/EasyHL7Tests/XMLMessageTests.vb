@@ -52,6 +52,26 @@ Public Class XMLMessageTests
     End Sub
 
     <Fact>
+    Public Sub PlacesSegmentsBetweenOthers()
+        Dim strORU As String = "MSH|^~\&|LAB|HOSP|EHR|HOSP|20240101120000||ORU^R01|MSG2|P|2.5" & vbCr &
+            "PID|1||12345^^^HOSP^MR||DOE^JOHN" & vbCr & "PV1|1|I" & vbCr & "OBR|1|||CBC" & vbCr &
+            "NTE|1||first" & vbCr & "OBX|1|NM|HGB||14" & vbCr
+        Dim oMsg As EasyHL7XMLMessage = OpenDefaultVendor("2.5").NewHL7XMLMessage()
+        Assert.True(oMsg.CreateFromHL7(strORU), oMsg.LastError)
+        Dim oPV1 As XmlElement = oMsg.GetSegment("PV1")
+        Dim oNTE As XmlElement = oMsg.GetSegment("NTE")
+        Assert.NotNull(oMsg.AddSegmentAfter(oMsg.GetSegment("PID"), "EVN"))
+        Assert.NotNull(oMsg.AddSegmentBefore(oPV1, "EVN"))
+        Assert.NotNull(oMsg.InsertSegmentAfter(oMsg.CloneSegment(oNTE), oNTE))
+        Assert.NotNull(oMsg.InsertSegmentBefore(oMsg.CloneSegment(oNTE), oMsg.GetSegment("OBR")))
+        Assert.NotNull(oMsg.ReplaceSegment(oPV1, oPV1.OuterXml.Replace(">I<", ">O<")))
+
+        Dim aNames = Split(oMsg.HL7.TrimEnd(ChrW(13)), vbCr).Select(Function(s) s.Substring(0, 3))
+        Assert.Equal("MSH PID EVN EVN PV1 NTE OBR NTE NTE OBX", String.Join(" ", aNames))
+        Assert.Equal("O", oMsg.GetFieldValue(oMsg.GetSegment("PV1"), 2))
+    End Sub
+
+    <Fact>
     Public Sub RefusesTextThatIsNotAnHL7Message()
         Dim oMsg As EasyHL7XMLMessage = OpenDefaultVendor("2.5").NewHL7XMLMessage()
         Assert.False(oMsg.CreateFromHL7("MSH|^~\&"))
