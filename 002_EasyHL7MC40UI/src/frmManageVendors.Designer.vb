@@ -31,6 +31,7 @@ Partial Class frmManageVendors
         Me.btnImport = New System.Windows.Forms.Button()
         Me.btnExport = New System.Windows.Forms.Button()
         Me.btnDelete = New System.Windows.Forms.Button()
+        Me.btnReport = New System.Windows.Forms.Button()
         Me.btnClose = New System.Windows.Forms.Button()
         Me.ImportFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.ExportFileDialog1 = New System.Windows.Forms.SaveFileDialog()
@@ -147,13 +148,23 @@ Partial Class frmManageVendors
         Me.btnDelete.Text = "Delete"
         Me.btnDelete.UseVisualStyleBackColor = True
         '
+        'btnReport
+        '
+        Me.btnReport.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnReport.Location = New System.Drawing.Point(498, 254)
+        Me.btnReport.Name = "btnReport"
+        Me.btnReport.Size = New System.Drawing.Size(110, 30)
+        Me.btnReport.TabIndex = 7
+        Me.btnReport.Text = "Report..."
+        Me.btnReport.UseVisualStyleBackColor = True
+        '
         'btnClose
         '
         Me.btnClose.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnClose.Location = New System.Drawing.Point(498, 344)
         Me.btnClose.Name = "btnClose"
         Me.btnClose.Size = New System.Drawing.Size(110, 30)
-        Me.btnClose.TabIndex = 7
+        Me.btnClose.TabIndex = 8
         Me.btnClose.Text = "Close"
         Me.btnClose.UseVisualStyleBackColor = True
         '
@@ -176,6 +187,7 @@ Partial Class frmManageVendors
         Me.CancelButton = Me.btnClose
         Me.ClientSize = New System.Drawing.Size(620, 386)
         Me.Controls.Add(Me.btnClose)
+        Me.Controls.Add(Me.btnReport)
         Me.Controls.Add(Me.btnDelete)
         Me.Controls.Add(Me.btnExport)
         Me.Controls.Add(Me.btnImport)
@@ -207,6 +219,7 @@ Partial Class frmManageVendors
     Friend WithEvents btnImport As System.Windows.Forms.Button
     Friend WithEvents btnExport As System.Windows.Forms.Button
     Friend WithEvents btnDelete As System.Windows.Forms.Button
+    Friend WithEvents btnReport As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button
     Friend WithEvents ImportFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents ExportFileDialog1 As System.Windows.Forms.SaveFileDialog

@@ -4,7 +4,8 @@ Imports EasyHL7MC40
 ''' Lists the vendors installed in strVendorPath. For the selected vendor: Properties
 ''' (frmVendorProperties) and Segments (frmEditSegments) need VendorEditingEnabled, New (a copy,
 ''' frmNewVendor) needs AllowCreate, Export AllowExport, Delete AllowDelete; Import needs
-''' AllowImport. blnUpdated is True after any change.
+''' AllowImport; Report (frmReports) VendorReportingEnabled. With a Password on the access level,
+''' the buttons wait for it to be entered. blnUpdated is True after any change.
 ''' </summary>
 Friend Class frmManageVendors
 
@@ -23,7 +24,7 @@ Friend Class frmManageVendors
 
     Private Sub frmManageVendors_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim blnLoaded As Boolean = LoadVendors(strVendorID)
-        SetAccess(blnLoaded)
+        SetAccess(blnLoaded AndAlso PasswordAccepted())
         If Not blnLoaded Then MessageBox.Show(LastError, "Error Loading Vendors")
     End Sub
 
@@ -38,7 +39,20 @@ Friend Class frmManageVendors
         btnImport.Enabled = blnHaveAccess AndAlso MyAccess.AllowImport
         btnExport.Enabled = blnHaveAccess AndAlso MyAccess.AllowExport
         btnDelete.Enabled = blnHaveAccess AndAlso MyAccess.AllowDelete
+        btnReport.Enabled = blnHaveAccess AndAlso MyAccess.VendorReportingEnabled
     End Sub
+
+    ''' <summary>
+    ''' True when the access level has no password or it has been entered; otherwise asks for it,
+    ''' counting the try. A wrong or cancelled answer leaves every button but Close disabled.
+    ''' </summary>
+    Private Function PasswordAccepted() As Boolean
+        If MyAccess Is Nothing OrElse Len(MyAccess.Password) = 0 Then Return True
+        If MyAccess.UserEnteredPassword = MyAccess.Password Then Return True
+        MyAccess.UserEnteredPassword = InputBox("Enter the password for the vendor manager.", "Vendor Manager Password")
+        MyAccess._PasswordAttempts += 1
+        Return MyAccess.UserEnteredPassword = MyAccess.Password
+    End Function
 
     ''' <summary>
     ''' (Re)reads the vendor list of strVendorPath and selects strSelectID. Shows nothing; failures
@@ -216,6 +230,34 @@ Friend Class frmManageVendors
             If Not DeleteVendor(CStr(itm.Tag)) Then
                 MessageBox.Show(LastError, "Error Deleting Vendor")
             End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the report of the selected vendor, opened on its own activated HL7Vendor.
+    ''' </summary>
+    Private Sub btnReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReport.Click
+        Try
+            Dim itm As ListViewItem = SelectedVendor()
+            If itm Is Nothing Then Exit Sub
+            Dim oVendor As New HL7Vendor
+            oVendor.HT__09HTActivate(ActivationKey())
+            oVendor.VendorPath = strVendorPath
+            If Not oVendor.OpenVendor(CStr(itm.Tag)) Then
+                MessageBox.Show(oVendor.LastError, "Error Opening Vendor")
+                Exit Sub
+            End If
+            Dim frm As New frmReports
+            frm.TopMost = TopMost
+            frm.HelpURL = HelpURL
+            frm.MyProductName = strProductName
+            frm.Website = Website
+            frm.IsMessageReport = False
+            frm.oVendor = oVendor
+            frm.ShowDialog(Me)
+            frm.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error")
         End Try

@@ -164,11 +164,26 @@ Public Class UIVendorManagerTests
         Assert.Equal("Access to the Vendor management subsystem is disabled", ui.LastError)
 
         ui.VendorAccess.GrantReadOnlyVendorAccess()
+        ui.VendorAccess.VendorReportingEnabled = False
+        Assert.Equal("btnExport", EnabledButtons(ui))
+
+        ui.VendorAccess.Password = "secret"
+        Assert.Equal("", EnabledButtons(ui, "guess"))
+        Assert.Equal(1, ui.VendorAccess.PasswordAttempts)
+        ui.VendorAccess.GrantAllVendorAccess()
+        Assert.Equal("btnProperties,btnSegments,btnNew,btnImport,btnExport,btnDelete,btnReport", EnabledButtons(ui, "secret"))
+        Assert.Equal(2, ui.VendorAccess.PasswordAttempts)
+        Assert.False(ui.UpdatesWereMade)
+    End Sub
+
+    ' Opens the vendor manager, answering its password prompt when given one, and lists the buttons it enables.
+    Private Shared Function EnabledButtons(ByVal ui As UI.UserInterfaces, Optional ByVal strPassword As String = Nothing) As String
         Dim strEnabled As String = ""
         Using oScript As New FormScript()
+            If strPassword IsNot Nothing Then oScript.Then("Vendor Manager Password", Sub(f) FormScript.FillPrompt(f, strPassword))
             oScript.Then("frmManageVendors", Sub(f As UI.frmManageVendors)
                                                  Assert.Equal(6, f.lvVendors.Items.Count)
-                                                 strEnabled = String.Join(",", New Button() {f.btnProperties, f.btnSegments, f.btnNew, f.btnImport, f.btnExport, f.btnDelete}.Where(Function(b) b.Enabled).Select(Function(b) b.Name))
+                                                 strEnabled = String.Join(",", New Button() {f.btnProperties, f.btnSegments, f.btnNew, f.btnImport, f.btnExport, f.btnDelete, f.btnReport}.Where(Function(b) b.Enabled).Select(Function(b) b.Name))
                                                  f.btnClose.PerformClick()
                                              End Sub)
             oScript.Start()
@@ -176,8 +191,29 @@ Public Class UIVendorManagerTests
             oScript.AssertDone()
             Assert.Equal(DialogResult.OK, iResult)
         End Using
-        Assert.Equal("btnExport", strEnabled)
-        Assert.False(ui.UpdatesWereMade)
+        Return strEnabled
+    End Function
+
+    <Fact>
+    Public Sub VendorManagerShowsTheReportOfTheSelectedVendor()
+        Dim ui As New UI.UserInterfaces(OpenDefaultVendor("2.5"))
+        Using oScript As New FormScript()
+            oScript.Then("frmManageVendors", Sub(f As UI.frmManageVendors)
+                                                 For Each itm As ListViewItem In f.lvVendors.Items
+                                                     itm.Selected = (itm.SubItems(1).Text = "2.3")
+                                                 Next
+                                                 f.btnReport.PerformClick()
+                                             End Sub) _
+                .Then("frmReports", Sub(f As UI.frmReports)
+                                        Assert.Equal("Default", f.VL2.Text)
+                                        Assert.Equal("2.3", f.VL4.Text)
+                                        f.DialogResult = DialogResult.Cancel
+                                    End Sub) _
+                .Then("frmManageVendors", Sub(f As UI.frmManageVendors) f.btnClose.PerformClick())
+            oScript.Start()
+            ui.ShowVendorManager()
+            oScript.AssertDone()
+        End Using
     End Sub
 
     <Fact>
