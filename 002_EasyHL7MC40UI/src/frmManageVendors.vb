@@ -236,27 +236,19 @@ Friend Class frmManageVendors
     End Sub
 
     ''' <summary>
-    ''' Shows the report of the selected vendor, opened on its own activated HL7Vendor.
+    ''' Shows the report of the selected vendor, opened by the report form on its own activated HL7Vendor.
     ''' </summary>
     Private Sub btnReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReport.Click
         Try
             Dim itm As ListViewItem = SelectedVendor()
             If itm Is Nothing Then Exit Sub
-            Dim oVendor As New HL7Vendor
-            oVendor.HT__09HTActivate(ActivationKey())
-            oVendor.VendorPath = strVendorPath
-            If Not oVendor.OpenVendor(CStr(itm.Tag)) Then
-                MessageBox.Show(oVendor.LastError, "Error Opening Vendor")
-                Exit Sub
-            End If
             Dim frm As New frmReports
             frm.TopMost = TopMost
             frm.HelpURL = HelpURL
             frm.MyProductName = strProductName
             frm.Website = Website
             frm.IsMessageReport = False
-            frm.oVendor = oVendor
-            frm.ShowDialog(Me)
+            If frm.OpenOVendor(itm.Text, itm.SubItems(1).Text, strVendorPath) Then frm.ShowDialog(Me)
             frm.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error")
