@@ -346,10 +346,10 @@ Friend Class EHVendorDataClass
             ' Cached tables and XML for this segment are dropped before the edit, so the next
             ' request rebuilds from the changed rows.
             If SegmentTableIsCached(strSegmentName) Then
-                _SegmentTablesCache.Remove(strSegmentName)
+                _SegmentTablesCache.Remove(strSegmentName.ToUpper)
             End If
             If SegmentXMLIsCached(strSegmentName) Then
-                _XMLSegmentCache.Remove(strSegmentName)
+                _XMLSegmentCache.Remove(strSegmentName.ToUpper)
             End If
             Dim strFilter As String = "Segment = " & SQuote(strSegmentName) & " And FieldNumber = " & intFieldToDelete.ToString
             Dim tarTable As DataTable = Me.ShadowTable(VDSTableIdentifier.EN_Fields)
@@ -558,7 +558,7 @@ Friend Class EHVendorDataClass
     '*****************************************************************************
     Friend Function RemoveDataTypeFromMemory(strDataType As String) As Boolean
         Try
-            If _VendorDataTypes.IndexOfKey(strDataType.ToUpper) >= 0 Then _VendorDataTypes.Remove(strDataType)
+            If _VendorDataTypes.IndexOfKey(strDataType.ToUpper) >= 0 Then _VendorDataTypes.Remove(strDataType.ToUpper)
             ' A type that does not exist counts as success. HL7DataTypeExists is also False when
             ' no vendor is open, so that case returns True as well.
             If Not HL7DataTypeExists(strDataType) Then Return True
@@ -784,6 +784,7 @@ Friend Class EHVendorDataClass
             Dim strGUID As String = vRec.Rows(0)("ItemGUID")
             If Len(strFileTitle) = 0 Then
                 SetError("Invalid vendor name: " & BracketIt(strVendor))
+                Return False
             End If
             If Not IsValidVersionNumber(strVersion) Then Return False
             ' With the same name and version, blnOverWrite replaces the existing entry. For a new
@@ -958,9 +959,10 @@ Friend Class EHVendorDataClass
             End If
             Return dtTo
         Catch ex As Exception
-            ' On failure the source table itself is returned, not a copy, so edits to the result
-            ' would then change the source.
-            Return dtFrom
+            ' On failure an empty table with the source's columns is returned, so edits to the
+            ' result never reach the source.
+            If dtFrom Is Nothing Then Return Nothing
+            Return dtFrom.Clone()
         End Try
     End Function
     Friend Function IsValidVersionNumber(sVersion As String) As Boolean
@@ -1326,7 +1328,7 @@ Friend Class EHVendorDataClass
     End Property
     Friend ReadOnly Property SegmentXMLIsCached(strSegmentName As String) As Boolean
         Get
-            If _XMLSegmentCache.IndexOfKey(strSegmentName) < 0 Then
+            If _XMLSegmentCache.IndexOfKey(strSegmentName.ToUpper) < 0 Then
                 Return False
             Else
                 Return True
@@ -1337,7 +1339,7 @@ Friend Class EHVendorDataClass
         Get
             Try
                 If SegmentXMLIsCached(strSegmentName) Then
-                    Return _XMLSegmentCache(strSegmentName)
+                    Return _XMLSegmentCache(strSegmentName.ToUpper)
                 Else
                     Return ""
                 End If
