@@ -21,6 +21,7 @@ Public Class EasyHL7LogFile
     Private _DateFormatString As String = "yyyyMMdd"
 
     Private LogQueue As ConcurrentQueue(Of LogEntry) = New ConcurrentQueue(Of LogEntry)
+    Private ReadOnly _WriteLock As New Object
 
 #End Region
 
@@ -258,6 +259,7 @@ Public Class EasyHL7LogFile
             End With
             Return True
         Catch Ex As Exception
+            ClearFSObjects()
             SetException(Ex.Message, "FlushLogQueueToDisk()", 1004438)
             Return False
         End Try
@@ -331,6 +333,7 @@ Public Class EasyHL7LogFile
     ''' </summary>
     Private Sub ClearFSObjects()
         Static ClearCount As Integer = 0
+        SyncLock _WriteLock
         Try
             ClearCount += 1
             If Not IsNothing(_LogfileBR) Then
@@ -359,6 +362,7 @@ Public Class EasyHL7LogFile
         Catch ex As Exception
 
         End Try
+        End SyncLock
     End Sub
 
     Private Function OpenFileStreams(ByVal obEntry As LogEntry) As Boolean
@@ -418,6 +422,7 @@ Public Class EasyHL7LogFile
         Static sSaveFilename As String = "NA"
         Static nWriteCount As Long = 0
 
+        SyncLock _WriteLock
         Try
             Dim blnError As Boolean = False
             ' Static values persist between calls on this instance. The file is reopened when the
@@ -468,6 +473,7 @@ Public Class EasyHL7LogFile
             RaiseEvent WriteLogError(obEntry, ErrMessage, FileAccessErrorCount)
             Return False
         End Try
+        End SyncLock
 
     End Function
 
@@ -688,6 +694,7 @@ Public Class EasyHL7LogFile
                     Else
                         nLastError = -1
                     End If
+                    obLE = New LogEntry
                 End If
 
                 Dim ConcQu As ConcurrentQueue(Of LogEntry) = LogQueue

@@ -51,6 +51,26 @@ Public Class LogFileTests
     End Sub
 
     <Fact>
+    Public Sub WorkerGoesOnWritingAfterItsLastEntryFailed()
+        Dim oLog As EasyHL7LogFile = OpenDefaultVendor().NewLogFile()
+        Dim strFolder As String = NewFolder("log")
+        oLog.LogFolder = strFolder
+        Dim oFailed As New System.Threading.ManualResetEvent(False)
+        AddHandler oLog.WriteLogError, Sub(oEntry As EasyHL7LogFile.LogEntry, strMessage As String, nCount As Integer) oFailed.Set()
+        Assert.True(oLog.StartLogging(), oLog.LastError)
+        Assert.True(oLog.AddLogEntry(New EasyHL7LogFile.LogEntry With {.LogItem = "lost", .sFileName = strFolder & "\missing\x.log"}))
+        Assert.True(oFailed.WaitOne(10000))
+        Assert.True(oLog.AddLogItem("after"))
+        Dim strFile As String = Path.Combine(strFolder, "LogFile.log")
+        Dim dtUntil As Date = Now.AddSeconds(10)
+        While Not File.Exists(strFile) AndAlso Now < dtUntil
+            System.Threading.Thread.Sleep(50)
+        End While
+        Assert.True(File.Exists(strFile))
+        Assert.True(oLog.StopLogging(), oLog.LastError)
+    End Sub
+
+    <Fact>
     Public Sub WritesDirectlyAndTestsItsSettingsAfterAStop()
         Dim oLog As EasyHL7LogFile = OpenDefaultVendor().NewLogFile()
         Dim strFolder As String = NewFolder("log")
