@@ -768,7 +768,7 @@ Public Class EasyHL7Message
             Dim i As Long
 
             'is the segment being added the last one
-            If lngPosition = modRegistration.oVB.UBound(Me.m_Segments) Then
+            If lngPosition = modRegistration.oVB.UBound(Me.m_Segments) AndAlso Not bIncludeDefault Then
 
                 ReDim Preserve Me.m_Segments(UBound(Me.m_Segments) + 1)
 
@@ -1419,7 +1419,7 @@ Public Class EasyHL7Message
                     If InStr(1, strLocal, Me.oVendors.BOM, CompareMethod.Binary) > 0 Then strLocal = Replace(strLocal, Me.oVendors.BOM, "", 1, , CompareMethod.Binary)
                     ' The EOM is looked for only in about the last ten characters, so an EOM-like
                     ' sequence earlier in the body is left in place.
-                    If InStr(Len(strLocal) - 10, strLocal, Me.oVendors.EOM, CompareMethod.Binary) > 0 Then strLocal = Replace(strLocal, Me.oVendors.EOM, "", Len(strLocal) - 10, 1, CompareMethod.Binary)
+                    If InStr(Math.Max(1, Len(strLocal) - 10), strLocal, Me.oVendors.EOM, CompareMethod.Binary) > 0 Then strLocal = Left$(strLocal, Math.Max(1, Len(strLocal) - 10) - 1) & Replace(strLocal, Me.oVendors.EOM, "", Math.Max(1, Len(strLocal) - 10), 1, CompareMethod.Binary)
 
                     'write the message as an array of bytes
                     writer1.Write(Encoding.Default.GetBytes(strLocal))
@@ -1450,7 +1450,7 @@ Public Class EasyHL7Message
                 If Not Me.SaveBOM_EOM Then
                     'Remove BOM and EOM if present
                     If InStr(1, strLocal, Me.oVendors.BOM, CompareMethod.Binary) > 0 Then strLocal = Replace(strLocal, Me.oVendors.BOM, "", 1, , CompareMethod.Binary)
-                    If InStr(Len(strLocal) - 10, strLocal, Me.oVendors.EOM, CompareMethod.Binary) > 0 Then strLocal = Replace(strLocal, Me.oVendors.EOM, "", Len(strLocal) - 10, 1, CompareMethod.Binary)
+                    If InStr(Math.Max(1, Len(strLocal) - 10), strLocal, Me.oVendors.EOM, CompareMethod.Binary) > 0 Then strLocal = Left$(strLocal, Math.Max(1, Len(strLocal) - 10) - 1) & Replace(strLocal, Me.oVendors.EOM, "", Math.Max(1, Len(strLocal) - 10), 1, CompareMethod.Binary)
 
                     'write the message as an array of bytes
                     writer1.Write(Encoding.Default.GetBytes(strLocal))

@@ -61,6 +61,14 @@ Public Class MessageTests
         Dim strBody As String = Written(ADT_A01)
         Assert.Equal(Encoding.ASCII.GetBytes(BOM & strBody & EOM & BOM & strBody & EOM), File.ReadAllBytes(strWrapped))
         Assert.Equal(Encoding.ASCII.GetBytes(strBody), File.ReadAllBytes(strPlain))
+
+        ' A message of ten characters or fewer is saved too.
+        Dim oShort As EasyHL7Message = OpenDefaultVendor("2.5").NewHL7Message()
+        oShort.CreateMessage()
+        oShort.SaveBOM_EOM = False
+        Dim strShort As String = Path.Combine(strFolder, "short.hl7")
+        Assert.True(oShort.Save(strShort), oShort.LastError)
+        Assert.Equal(oShort.HL7, File.ReadAllText(strShort))
     End Sub
 
     <Fact>
