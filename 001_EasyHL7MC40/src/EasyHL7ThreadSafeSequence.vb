@@ -146,6 +146,7 @@ Public Class EasyHL7ThreadSafeSequence
         _StartValue = intStartingValue
         _MaxValue = intMaximumValue
         _Value = intStartingValue
+        _PadLength = Len(_MaxValue.ToString)
     End Sub
     Public Sub New(ByVal intMaximumValue As Integer)
         ' A maximum below 2 is raised to 2. One above the limit keeps the default maximum. The
