@@ -79,7 +79,7 @@ Public Class HL7FileAnalyzer
                     ' Access is exclusive, so opening fails if another process holds the file. The
                     ' lock is kept until CloseHL7File, including after the analysis, so
                     ' GetHL7Message can read messages back.
-                    fs = New FileStream(strFilename, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                    fs = New FileStream(strFilename, FileMode.Open, FileAccess.Read, FileShare.None)
                 Catch ex As Exception
                     CloseHL7File()
                     sErrorText = "File Access Error"
@@ -276,7 +276,13 @@ Public Class HL7FileAnalyzer
                     .CurrentPos = retFP.MessageStart
                     .BlockSize = retFP.MessageSize
                     ' -----------------------------------------------------------
+                    .enError = EHFA_ErrorType.EHFA_NoError
                     sMsg = .ReadBlock
+                    If .enError <> EHFA_ErrorType.EHFA_NoError Then
+                        SetError(.sErrorText, .enError)
+                        retFP.SetError(LastError)
+                        Return retFP
+                    End If
                     ' -----------------------------------------------------------
                 End With
                 nID = oVB.Instr(sMsg, EOM, clsVB.CompareMethod.CompMethodBinary)
@@ -648,6 +654,7 @@ ThereIsError:
             ' ---------------------------------------------------------------
         Catch ex As Exception
             SetError(ex.Message, EHFA_ErrorType.EHFA_SystemError)
+            blnInProcess = False
             CloseHL7File()
         End Try
 ThereIsError:

@@ -61,6 +61,8 @@ Public Class FileAnalyzerTests
         Assert.False(oAnalyzer.GetMessagePointer(75).MessageLoaded)
         Assert.Equal(Message(75), oAnalyzer.GetHL7Message(75).MessageText)
         Assert.Equal(Message(150), oAnalyzer.GetHL7Message(150).MessageText)
+        Dim oLast As HL7MsgFilePointer = oAnalyzer.GetMessagePointer(150)
+        Assert.Equal(New FileInfo(strFile).Length, oLast.MessageStart + oLast.MessageSize - 1)
         Assert.True(oAnalyzer.Clear())
     End Sub
 
