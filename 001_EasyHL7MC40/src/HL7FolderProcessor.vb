@@ -577,7 +577,7 @@ Public Class HL7FolderProcessor
                 ShowSettings = HFPSaveDialogResult.HFP_DialogError
                 Exit Function
             End If
-            Dim myDlg As New frmProcessorSettings
+            Using myDlg As New frmProcessorSettings
             myDlg.oVendor = oVendors
             myDlg.strINIFileName = strFileName
             myDlg.ShowDialog()
@@ -586,6 +586,7 @@ Public Class HL7FolderProcessor
             Else
                 ShowSettings = HFPSaveDialogResult.HFP_DialogSavedChanges
             End If
+            End Using
 
         Catch ex As Exception
             SetError(ex.Message)
