@@ -56,7 +56,11 @@ Public Class MC40XML
             With _Document
                 If blnOverWriteIfExists = True Then
                     If System.IO.File.Exists(strFileName) Then
+                        Dim strTempFile As String = strFileName & "." & Guid.NewGuid().ToString("N") & ".tmp"
+                        .Save(strTempFile)
                         System.IO.File.Delete(strFileName)
+                        System.IO.File.Move(strTempFile, strFileName)
+                        Return True
                     End If
                 ElseIf blnExists Then
                     SetError("File already exists!")
@@ -123,8 +127,8 @@ Public Class MC40XML
             xmlFragment.XmlResolver = Nothing
             xmlFragment.LoadXml(strXML)
             ' The node must be imported to belong to this document before it can be appended. Only
-            ' the fragment's first child is taken, and anything after it is dropped.
-            xmlNode = _Document.ImportNode(xmlFragment.FirstChild, True)
+            ' the fragment's root element is taken, and anything else is dropped.
+            xmlNode = _Document.ImportNode(xmlFragment.DocumentElement, True)
             xmlFragment = Nothing
             Return ixmlParent.AppendChild(xmlNode)
         Catch ex As Exception
