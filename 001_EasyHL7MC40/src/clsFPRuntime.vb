@@ -36,6 +36,7 @@ Friend Class clsFPRuntime
     Private WithEvents oAnalyzer As HL7FileAnalyzer
 
     Private SkippedNewFiles As Boolean
+    Private ReadOnly oPollLock As New Object
     Private DateNextPoll As Date
 
     ''' <summary>
@@ -80,7 +81,7 @@ Friend Class clsFPRuntime
                     End If
                     cnt = 1
                     Do
-                        strNewFilename = aExt(0) & "." & Format(oVB.MyNow, "yyyyMMddhhmmss") & "." & PadLeft(cnt, "0", 4) & "." & aExt(UBound(aExt))
+                        strNewFilename = aExt(0) & "." & Format(oVB.MyNow, "yyyyMMddHHmmss") & "." & PadLeft(cnt, "0", 4) & "." & aExt(UBound(aExt))
                         cnt = cnt + 1
                     Loop Until Not (IsFile(oProcessor.ErrorFolder & strNewFilename))
                     File.Copy(fn, oProcessor.ErrorFolder & strNewFilename, True)
@@ -129,7 +130,7 @@ Friend Class clsFPRuntime
                     End If
                     cnt = 1
                     Do
-                        strNewFilename = aExt(0) & "." & Format(oVB.MyNow, "yyyyMMddhhmmss") & "." & PadLeft(cnt, "0", 4) & "." & aExt(UBound(aExt))
+                        strNewFilename = aExt(0) & "." & Format(oVB.MyNow, "yyyyMMddHHmmss") & "." & PadLeft(cnt, "0", 4) & "." & aExt(UBound(aExt))
                         cnt = cnt + 1
                     Loop Until Not (IsFile(oProcessor.ArchiveFolder & strNewFilename))
                     File.Copy(fn, oProcessor.ArchiveFolder & strNewFilename, True)
@@ -154,6 +155,7 @@ Friend Class clsFPRuntime
       SkippedNewFiles = False
       Dim bNeedtoSort As Boolean = False
       Dim diMessageFolder As DirectoryInfo = Nothing
+      Dim aFolderFiles() As System.IO.FileInfo = Nothing
       Dim dtFileDate As Date
       Dim nFileSize As Long
       Dim strFileName As String
@@ -172,6 +174,7 @@ Friend Class clsFPRuntime
       'get the file system entry for the passed path
       Try
         diMessageFolder = New DirectoryInfo(oProcessor.MessageFolder)
+        aFolderFiles = diMessageFolder.GetFiles("*." & oProcessor.HL7FileExtension)
       Catch ex As Exception
         'there was some kind of error
         'raise it as the the operation cannot succeed
@@ -183,7 +186,7 @@ Friend Class clsFPRuntime
         dtDirectoryListing = Nothing
         Exit Sub
       End Try
-      For Each oFile As System.IO.FileInfo In diMessageFolder.GetFiles("*." & oProcessor.HL7FileExtension)
+      For Each oFile As System.IO.FileInfo In aFolderFiles
         bProcessFile = True
         dtFileDate = oFile.LastWriteTime
         nFileSize = oFile.Length
@@ -191,9 +194,8 @@ Friend Class clsFPRuntime
         If nFileSize > 0 Then
           ' Files no older than MinimumFileAge seconds are left in the folder for a later poll.
           If oProcessor.MinimumFileAge > 0 Then
-            If DateDiff(Microsoft.VisualBasic.DateInterval.Second, dtFileDate, oVB.MyNow) > oProcessor.MinimumFileAge Then
+            If DateDiff(Microsoft.VisualBasic.DateInterval.Second, dtFileDate, oVB.MyNow) <= oProcessor.MinimumFileAge Then
               SkippedNewFiles = True
-            Else
               bProcessFile = False
             End If
           End If
@@ -430,7 +432,12 @@ Friend Class clsFPRuntime
           Exit Sub
         End If
 
-        bPolling = True
+        SyncLock oPollLock
+            If bPolling Then
+                Exit Sub
+            End If
+            bPolling = True
+        End SyncLock
         ' While a file that failed to dispatch is still present, the folder is not polled and the
         ' error is re-raised every 10 seconds. Once the file is gone, polling resumes.
         If oProcessor.ProcessorState = HL7FolderProcessor.HFPObjectState.HFP_FileDispatchError Then
