@@ -38,9 +38,10 @@ Module modAlraRixCommon
             Return dtTo
 
         Catch ex As Exception
-            ' On failure the source table itself is returned, not a copy, so changes made by the
-            ' caller reach the source.
-            Return dtFrom
+            ' On failure an empty table with the source's columns is returned, so changes made by
+            ' the caller never reach the source.
+            If dtFrom Is Nothing Then Return Nothing
+            Return dtFrom.Clone()
         End Try
     End Function
 
@@ -78,7 +79,7 @@ Module modAlraRixCommon
         Dim strThisDate As String
 
         Try
-            strThisDate = Format(oVB.MyNow, "yyyyMMddhhmmss")
+            strThisDate = Format(oVB.MyNow, "yyyyMMddHHmmss")
             If strThisDate <> strLastDate Then
                 strLastDate = strThisDate
             End If
