@@ -63,8 +63,8 @@ Module modRegistration
             Exit Function
         End If
 
+        Dim fs As FileStream = Nothing
         Try
-            Dim fs As FileStream
             '   Open file for reading bytes
             fs = New FileStream(sFileName, FileMode.Open, FileAccess.Read)
 
@@ -106,6 +106,7 @@ Module modRegistration
 
         Catch ex As Exception
 
+            If fs IsNot Nothing Then fs.Close()
             oNullStr.sLastError = ex.Message
             oNullStr.nErrorNumber = 999
             oNullStr.Success = False
@@ -127,6 +128,9 @@ Module modRegistration
         PUB_CreateBase64File = False
 
         Try
+            'string to binary array
+            bytes = System.Convert.FromBase64String(strBase64)
+
             If IsFile(strFileName) Then
 
                 If Not bOverWriteFile Then Exit Function
@@ -138,8 +142,6 @@ Module modRegistration
 
             If strBase64.Length = 0 Then Exit Function
 
-            'string to binary array
-            bytes = System.Convert.FromBase64String(strBase64)
             'output file
             fs = New System.IO.FileStream(strFileName, IO.FileMode.Create, IO.FileAccess.Write)
             'stream
@@ -206,7 +208,7 @@ Module modRegistration
         oNullStr.nErrorNumber = 0
         oNullStr.Success = True
 
-        If strText.Length = 0 Then
+        If String.IsNullOrEmpty(strText) Then
             PUB_EncodeBase64 = oNullStr
             Exit Function
         End If
