@@ -31,11 +31,13 @@ Module CommonFunctions
 
             ' Cancel returns "", the same value an empty choice would give.
             If oForm.DialogResult = Windows.Forms.DialogResult.Cancel Then
+                oForm.Dispose()
                 oForm = Nothing
                 Return ""
             End If
 
             Dim strResult As String = oForm.strAscii
+            oForm.Dispose()
             oForm = Nothing
 
             Return strResult
@@ -245,6 +247,7 @@ Module CommonFunctions
 bye:
         If bVerbose Then MsgBox(Err.Description, vbCritical, "LoadRSFromFile()")
         Err.Clear()
+        KillRS(rs)
 
         Return Nothing
     End Function
