@@ -333,7 +333,7 @@ Public Class EasyHL7RichTextBox
                 ' CR and LF are removed so the raw segment prints as one line.
                 strData = RemoveLFs(strData)
                 If (Len(strData) > Me.MaxHl7SegmentRawSize) Then
-                    strData = strData.Substring(0, Me.MaxHl7SegmentRawSize - 1)
+                    strData = strData.Substring(0, Me.MaxHl7SegmentRawSize)
                     AddLabelData("Raw Value [Truncated]: ", strData, True)
                 Else
                     AddLabelData("Raw Value: ", strData, True)
@@ -398,7 +398,7 @@ Public Class EasyHL7RichTextBox
                             fSize = 8
                             strData = .Value
                             If Len(strData) > Me.MaxHl7FieldRawSize Then
-                                strData = strData.Substring(0, Me.MaxHl7FieldRawSize - 1)
+                                strData = strData.Substring(0, Me.MaxHl7FieldRawSize)
                                 AddLabelData("Raw Value [Truncated]: ", strData, True)
                             Else
                                 AddLabelData("Raw Value: ", strData, True)
@@ -565,8 +565,8 @@ Public Class EasyHL7RichTextBox
                         InsertSeparator(55)
                         strX = .Value
                         strX = RemoveLFs(strX)
-                        If (Len(strX) > Me.MaxHl7SegmentRawSize) Then
-                            strX = strX.Substring(0, Me.MaxHl7SegmentRawSize - 1)
+                        If (Me.MaxHl7SegmentRawSize > 0 AndAlso Len(strX) > Me.MaxHl7SegmentRawSize) Then
+                            strX = strX.Substring(0, Me.MaxHl7SegmentRawSize)
                             AddLabelData("Raw Value [Truncated]:", strX, True)
                         Else
                             AddLabelData("Raw Value:", strX, True)
@@ -791,7 +791,7 @@ Public Class EasyHL7RichTextBox
                 strData = SegmentTemplate.Value
                 strData = RemoveLFs(strData)
                 If (Len(strData) > Me.MaxHl7SegmentRawSize) Then
-                    strData = strData.Substring(0, Me.MaxHl7SegmentRawSize - 1)
+                    strData = strData.Substring(0, Me.MaxHl7SegmentRawSize)
                     AddLabelData("Raw Value [Truncated]: ", strData, True)
                 Else
                     AddLabelData("Raw Value: ", strData, True)
@@ -849,7 +849,7 @@ Public Class EasyHL7RichTextBox
                         fSize = 8
                         strData = .Value
                         If Len(strData) > Me.MaxHl7FieldRawSize Then
-                            strData = strData.Substring(0, Me.MaxHl7FieldRawSize - 1)
+                            strData = strData.Substring(0, Me.MaxHl7FieldRawSize)
                             AddLabelData("Raw Value [Truncated]: ", strData, True)
                         Else
                             AddLabelData("Raw Value: ", strData, True)
@@ -3032,8 +3032,10 @@ Public Class EasyHL7RichTextBox
                 End If
             End With
             ' ValidateVendor reloads the definition data and resets the blank-field cache. The
-            ' report cache is not touched here, so a CacheID used before the switch still returns
-            ' the report built for the earlier vendor.
+            ' cached data-type blocks are dropped, but reports cached under a CacheID are not
+            ' touched here, so a CacheID used before the switch still returns the report built
+            ' for the earlier vendor.
+            ClearDataTypeInserts()
             Return ValidateVendor()
         Catch ex As Exception
             SetError(ex.Message)
@@ -3042,6 +3044,14 @@ Public Class EasyHL7RichTextBox
             Return False
         End Try
     End Function
+
+    Private Sub ClearDataTypeInserts()
+        Dim oKeys(_RTFCache.Count - 1) As Object
+        _RTFCache.Keys.CopyTo(oKeys, 0)
+        For Each oKey As Object In oKeys
+            If CStr(oKey).StartsWith("_DTINSERT.") Then RemoveReportFromCache(CStr(oKey))
+        Next
+    End Sub
 
     Friend Sub FillFieldCache()
         Try
