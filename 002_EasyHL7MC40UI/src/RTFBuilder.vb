@@ -266,6 +266,7 @@ Public Class RTFBuilder
                 .strText = ""
                 .rtfText = strRTF
                 .ShowDialog(objOwnerForm)
+                .Dispose()
             End With
         Catch ex As Exception
         End Try
@@ -278,6 +279,7 @@ Public Class RTFBuilder
                 .strText = ""
                 .rtfText = strRTF
                 .ShowDialog()
+                .Dispose()
             End With
         Catch ex As Exception
         End Try
