@@ -172,7 +172,8 @@ Public Class UserInterfaces
                 UIChooseDataType._StrVendorVersion = objHL7Vendor.VendorVersion
                 UIChooseDataType._StrVendorPath = mySel("VENDORPATH")
                 mySel.HL7DialogResult = UIChooseDataType.ShowDialog()
-                If UIChooseDataType.DialogResult <> System.Windows.Forms.DialogResult.OK Then
+                UIChooseDataType.Dispose()
+                If mySel.HL7DialogResult <> System.Windows.Forms.DialogResult.OK Then
                     ' On cancel the default is cleared, so a caller reading DATATYPE never
                     ' takes the default as the user's choice.
                     mySel("DATATYPE") = ""
@@ -261,7 +262,8 @@ Public Class UserInterfaces
             uiSelect._StrVendorVersion = _Vendor.VendorVersion
             uiSelect._StrVendorPath = _Vendor.VendorPath
             mySel.HL7DialogResult = uiSelect.ShowDialog()
-            If uiSelect.DialogResult <> System.Windows.Forms.DialogResult.OK Then
+            uiSelect.Dispose()
+            If mySel.HL7DialogResult <> System.Windows.Forms.DialogResult.OK Then
                 mySel("DATATYPE") = ""
                 mySel.SetError("User Cancelled")
                 Return (mySel)
@@ -439,6 +441,9 @@ Public Class UserInterfaces
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function ChooseHL7Table(ByVal oVendor As HL7Vendor, ByVal intDefaultTable As Integer) As UISelection
+        ' The caller's value is saved before it is cleared, so every exit path can put it
+        ' back.
+        Dim blnAllowEditFull As Boolean = VendorAccess.AllowEditFull
         Try
             Dim mySel As New UISelection
             mySel.HL7DialogResult = DialogResult.Abort
@@ -456,9 +461,6 @@ Public Class UserInterfaces
                 End If
             End With
             Dim frm As New frmChooseTable
-            ' The caller's value is saved before it is cleared, so both exit paths can put it
-            ' back.
-            Dim blnAllowEditFull As Boolean = VendorAccess.AllowEditFull
             ' Full editing is switched off while the table picker is open and restored on both
             ' the OK and cancel paths, so choosing a table never allows full table edits.
             ' Turning it off leaves the annotation flag as it was. Turning it back on also
@@ -487,15 +489,18 @@ Public Class UserInterfaces
                 ' the default, which is 0 unless given.
                 mySel("TABLEID") = "-1"
                 mySel.SetError("User Cancelled")
+                frm.Dispose()
                 Return (mySel)
             End If
             VendorAccess.AllowEditFull = blnAllowEditFull
             mySel("TABLENAME") = frm.strTableName
             mySel("TABLEGUID") = frm.strTableGUID
             mySel("TABLEID") = frm.intDefaultTableID.ToString
+            frm.Dispose()
             frm = Nothing
             Return mySel
         Catch ex As Exception
+            VendorAccess.AllowEditFull = blnAllowEditFull
             Dim mySel As New UISelection()
             mySel.HL7DialogResult = System.Windows.Forms.DialogResult.Abort
             mySel.SetError(ex.Message)
@@ -556,6 +561,7 @@ Public Class UserInterfaces
                 ' Unlike ChooseHL7Table, TABLEID keeps the default passed in on cancel instead
                 ' of becoming "-1".
                 mySel.SetError("User Cancelled")
+                frm.Dispose()
                 Return mySel
             End If
             If frm.blnUpdated Then
@@ -564,6 +570,7 @@ Public Class UserInterfaces
             mySel("TABLENAME") = frm.strTableName
             mySel("TABLEGUID") = frm.strTableGUID
             mySel("TABLEID") = frm.intDefaultTableID.ToString
+            frm.Dispose()
             frm = Nothing
             Return mySel
         Catch ex As Exception
@@ -706,6 +713,10 @@ Public Class UserInterfaces
                 ' This goes through the property, so later dialogs opened by this class use
                 ' the new path.
                 VendorPath = frm.strVendorPath
+                _Vendor.VendorPath = frm.strVendorPath
+                If Len(_CurrentVendorID) > 0 Then
+                    _Vendor.OpenVendor(_CurrentVendorID)
+                End If
             End If
             frm = Nothing
             Return iRes
