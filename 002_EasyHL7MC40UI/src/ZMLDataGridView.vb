@@ -134,8 +134,8 @@ Friend Class ZMLDataGridView
             Dim bOK As Boolean = MyVendorDS.OpenVendor(strVendorName, strVendorVersion)
             ' The returned table is discarded. The call only matters for the error it may set.
             If bOK Then BuildShadowTables()
-            ' This replaces any error just set by BuildShadowTables. An empty LastError from the
-            ' vendor object leaves IsError False even when the shadow build failed.
+            ' An error set by BuildShadowTables is kept and the open is reported as failed.
+            If IsError Then Return False
             SetError(MyVendorDS.LastError)
             Return bOK
         Catch ex As Exception
@@ -253,9 +253,9 @@ Friend Class ZMLDataGridView
         Try
             ' deleted keys are stored in a string separated by tabs
             If Len(Value) = 0 Then Exit Sub
-            ' The check is a substring match. A value that appears anywhere in the list, including
-            ' inside a longer key, counts as already present and is not added.
-            If InStr(_DeletedKeys, Value) > 0 Then Exit Sub
+            ' The check matches whole tab-separated entries only. A value already in the list is
+            ' not added again.
+            If InStr(vbTab & _DeletedKeys & vbTab, vbTab & Value & vbTab) > 0 Then Exit Sub
             If Len(_DeletedKeys) = 0 Then
                 _DeletedKeys = Value
             Else
