@@ -147,6 +147,7 @@ Friend Class clsVendorReports
 
       Dim oDV As New DataView()
       oDV.Table = oVDS._HL7VendorsTable
+      oDV.RowFilter = strCriteria
       ' Vendors are listed by name, then by HL7 version.
       oDV.Sort = "Vendor ASC, Version ASC"
       For D0 As Integer = 0 To oDV.Count - 1
