@@ -341,8 +341,8 @@ Friend Class frmAddEditDataType
                 im = .NewRow
                 ' Components are kept numbered 1..n, so the next number is count + 1. With 3 rows,
                 ' the new row is 4, "Component #4", with type ST by default.
-                im("COMPONENT") = .Rows.Count + 1
-                im("DESCRIPTION") = "Component #" & (.Rows.Count + 1).ToString
+                im("COMPONENT") = .DefaultView.Count + 1
+                im("DESCRIPTION") = "Component #" & (.DefaultView.Count + 1).ToString
                 im("COMPONENTTYPE") = "ST"
                 im("ITEMGUID") = System.Guid.NewGuid.ToString
                 .Rows.Add(im)
@@ -504,6 +504,13 @@ Friend Class frmAddEditDataType
                 im("Record_ID") = 0
                 im("ItemGUID") = System.Guid.NewGuid.ToString()
                 im("Notes") = ""
+            Else
+                Dim oldDT As DataTable = oVDS.CloneDataTable(oVDS(VDSTableIdentifier.EN_DataTypes), "HL7TYPE = " & SQuote(txtDataType.Text.ToUpper))
+                If oldDT.Rows.Count > 0 Then
+                    im("Record_ID") = oldDT.Rows(0)("Record_ID")
+                    im("ItemGUID") = oldDT.Rows(0)("ItemGUID")
+                    im("Notes") = oldDT.Rows(0)("Notes")
+                End If
             End If
             '
             im("Vendor") = _StrVendorName

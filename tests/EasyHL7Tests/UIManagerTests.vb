@@ -11,6 +11,12 @@ Public Class UIManagerTests
         Dim ui As New EasyHL7MC40_UI.UserInterfaces(oVendor)
         Dim lstSeen As New List(Of String)
         Dim iResult As DialogResult
+        Dim strGuid As String = ""
+        Dim aGuid As Func(Of String) = Function()
+                                           Dim ds As New DataSet()
+                                           ds.ReadXml(strFile, XmlReadMode.ReadSchema)
+                                           Return CStr(ds.Tables("HL7_DATATYPEDEFINITIONS").Select("HL7Type = 'ZZT'")(0)("ItemGUID"))
+                                       End Function
         Using drv As New FormScript()
             drv.Then(Of EasyHL7MC40_UI.frmManageDataTypes)(Sub(f)
                                                                 lstSeen.Add(FormScript.Picked(f.lvTypes))
@@ -25,6 +31,7 @@ Public Class UIManagerTests
                                                             End Sub) _
                .Then(Of EasyHL7MC40_UI.frmManageDataTypes)(Sub(f)
                                                                 lstSeen.Add(FormScript.Picked(f.lvTypes) & "=" & TypeInFile(strFile, "ZZT"))
+                                                                strGuid = aGuid()
                                                                 f.btnEdit.PerformClick()
                                                             End Sub) _
                .Then(Of EasyHL7MC40_UI.frmAddEditDataType)(Sub(f)
@@ -35,6 +42,7 @@ Public Class UIManagerTests
                                                             End Sub) _
                .Then(Of EasyHL7MC40_UI.frmManageDataTypes)(Sub(f)
                                                                 lstSeen.Add(TypeInFile(strFile, "ZZT"))
+                                                                Assert.Equal(strGuid, aGuid())
                                                                 Assert.True(f.DeleteDataType("ZZT"), f.LastError)
                                                                 lstSeen.Add(TypeInFile(strFile, "ZZT") & "/" & f.lvTypes.Items.Count)
                                                                 f.btnClose.PerformClick()
