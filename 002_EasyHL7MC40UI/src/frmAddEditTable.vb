@@ -116,15 +116,15 @@ Friend Class frmAddEditTable
                 Select Case colName
                     Case "BTN_DELETE"
 
-                        ' The key is read before the row is removed. RemoveAt drops the DataRow
-                        ' outright and AcceptChanges leaves no Deleted state, so AddDeletedKey is
-                        ' the only record of the delete.
+                        ' The key is read before the row is removed. The clicked grid row's DataRow
+                        ' is dropped outright and AcceptChanges leaves no Deleted state, so
+                        ' AddDeletedKey is the only record of the delete.
                         Dim sID As String = .Rows(e.RowIndex).Cells(.ZMLKeyField).Value
                         Dim oDT As DataTable
                         oDT = DG1.DataSource
 
                         .AddDeletedKey(sID)
-                        oDT.Rows.RemoveAt(e.RowIndex)
+                        oDT.Rows.Remove(CType(.Rows(e.RowIndex).DataBoundItem, DataRowView).Row)
                         oDT.AcceptChanges()
                         DG1.Refresh()
                         DG1.IsDirty = True
@@ -348,7 +348,7 @@ Friend Class frmAddEditTable
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error Saving")
 
         End Try
 
@@ -417,6 +417,17 @@ Friend Class frmAddEditTable
     ''' </summary>
     Private Sub btnLoseChanges_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLoseChanges.Click
         Try
+            If intDefaultTableID = 0 Then
+                TextBox2.Text = ""
+                ComboBox1.SelectedIndex = 0
+            Else
+                TextBox2.Text = strTableName
+                If strTableOwner.ToUpper = "USER" Then
+                    ComboBox1.SelectedIndex = 0
+                Else
+                    ComboBox1.SelectedIndex = 1
+                End If
+            End If
             BtnSave.Enabled = False
             btnLoseChanges.Enabled = False
 

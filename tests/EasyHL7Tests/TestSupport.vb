@@ -152,6 +152,11 @@ Friend Class FormScript
         f.AcceptButton.PerformClick()
     End Sub
 
+    ' Runs a row button of a dialog's grid the way a click on that cell does.
+    Friend Shared Sub ClickCell(ByVal f As Form, ByVal dg As DataGridView, ByVal strColumn As String, ByVal nRow As Integer)
+        f.GetType().GetMethod("DG1_CellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {dg, New DataGridViewCellEventArgs(dg.Columns(strColumn).Index, nRow)})
+    End Sub
+
     ' Selects the list entry whose first column is strText (and only that one).
     Friend Shared Sub Pick(ByVal lv As ListView, ByVal strText As String)
         For Each itm As ListViewItem In lv.Items

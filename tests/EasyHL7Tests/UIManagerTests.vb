@@ -100,6 +100,11 @@ Public Class UIManagerTests
                                                              f.TextBox3.Text = "X"
                                                              f.TextBox4.Text = "Test code"
                                                              f.btnAddToTable.PerformClick()
+                                                             ' a code added ahead of the others sorts first and is deleted from there
+                                                             f.TextBox3.Text = "A"
+                                                             f.TextBox4.Text = "Gone"
+                                                             f.btnAddToTable.PerformClick()
+                                                             FormScript.ClickCell(f, f.DG1, "BTN_DELETE", 0)
                                                              f.BtnSave.PerformClick()
                                                          End Sub) _
                .Then(Of EasyHL7MC40_UI.frmChooseTable)(Sub(f)

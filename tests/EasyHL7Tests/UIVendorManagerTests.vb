@@ -1,12 +1,6 @@
-Imports System.Reflection
 Imports UI = EasyHL7MC40_UI
 
 Public Class UIVendorManagerTests
-
-    ' Runs a row button of a dialog's grid the way a click on that cell does.
-    Private Shared Sub ClickCell(ByVal f As Form, ByVal dg As DataGridView, ByVal strColumn As String, ByVal nRow As Integer)
-        f.GetType().GetMethod("DG1_CellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {dg, New DataGridViewCellEventArgs(dg.Columns(strColumn).Index, nRow)})
-    End Sub
 
     Private Shared Function RowOf(ByVal dg As DataGridView, ByVal strColumn As String, ByVal strValue As String) As Integer
         For Each r As DataGridViewRow In dg.Rows
@@ -77,13 +71,13 @@ Public Class UIVendorManagerTests
                                             Assert.Contains("added successfully", FormScript.MessageText(f))
                                             FormScript.Click(f, "OK")
                                         End Sub) _
-                .Then("frmEditSegments", Sub(f As UI.frmEditSegments) ClickCell(f, f.DG1, "BTN_ANNOTATE", RowOf(f.DG1, "SEGMENT", "ZZT"))) _
+                .Then("frmEditSegments", Sub(f As UI.frmEditSegments) FormScript.ClickCell(f, f.DG1, "BTN_ANNOTATE", RowOf(f.DG1, "SEGMENT", "ZZT"))) _
                 .Then("frmEditAnnotationSingle", Sub(f As UI.frmEditAnnotationSingle)
                                                      Assert.Contains("Test segment", f.RTHeader.Text)
                                                      f.RTFData.Text = "Note by test"
                                                      f.ButtonOK.PerformClick()
                                                  End Sub) _
-                .Then("frmEditSegments", Sub(f As UI.frmEditSegments) ClickCell(f, f.DG1, "BTN_EDITFIELDS", RowOf(f.DG1, "SEGMENT", "PID"))) _
+                .Then("frmEditSegments", Sub(f As UI.frmEditSegments) FormScript.ClickCell(f, f.DG1, "BTN_EDITFIELDS", RowOf(f.DG1, "SEGMENT", "PID"))) _
                 .Then("frmEditFields", Sub(f As UI.frmEditFields)
                                            Assert.True(f.DG1.Rows.Count > 5)
                                            Assert.Equal("1", CStr(f.DG1.Rows(0).Cells("FIELDNUMBER").Value))
