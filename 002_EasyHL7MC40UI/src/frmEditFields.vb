@@ -157,6 +157,7 @@ Friend Class frmEditFields
                     HLRuntime = New clsVendorReports
                     If Not HLRuntime.Initialize(strVendorName, strVendorVersion, strVendorPath) Then
                         MessageBox.Show(HLRuntime.LastError, "Error Generating Report")
+                        GoTo CleanupAndExit
                     End If
                     strBody = HLRuntime.HL7TableReport(CInt(strTableID))
                     If HLRuntime.IsError Then
@@ -210,6 +211,7 @@ CleanupAndExit:
                     HLRuntime = New clsVendorReports
                     If Not HLRuntime.Initialize(strVendorName, strVendorVersion, strVendorPath) Then
                         MessageBox.Show(HLRuntime.LastError, "Error Generating Report")
+                        GoTo CleanupAndExit
                     End If
                     strBody = HLRuntime.DataTypeReport(strCurrentDataType)
                     If HLRuntime.IsError Then
@@ -357,6 +359,8 @@ CleanupAndExit:
 
     End Sub
     Private Sub DG1_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellContentClick
+        Dim blnSaveAccess As Boolean = False
+        Dim blnAccessSet As Boolean = False
 
         Try
             Dim intRow As Integer = e.RowIndex
@@ -376,12 +380,13 @@ CleanupAndExit:
                         ' AllowEditFull is temporarily replaced by the radio state so the
                         ' properties dialog follows the read-only/update choice. The saved value
                         ' is put back on cancel and after the row is updated.
-                        Dim blnSaveAccess As Boolean = MyAccess.AllowEditFull
+                        blnSaveAccess = MyAccess.AllowEditFull
                         Dim intMaxF As Integer = GetMaxFieldNumber()
                         ' A zero maximum means no field numbers were read, so the dialog is not
                         ' opened.
                         If intMaxF = 0 Then Exit Sub
                         MyAccess.AllowEditFull = RadioAllowUpdates.Checked
+                        blnAccessSet = True
                         Dim XFrm03 As New frmAddEditField
                         XFrm03.MyAccess = MyAccess
                         XFrm03.MyVendorDS = MyVendorDS
@@ -513,6 +518,7 @@ CleanupAndExit:
 
 
         Catch ex As Exception
+            If blnAccessSet Then MyAccess.AllowEditFull = blnSaveAccess
             MessageBox.Show(ex.Message, "Error updating fields!")
         End Try
     End Sub
@@ -795,6 +801,7 @@ CleanupAndExit:
                 ' The shift happens before the new row is added, so the new row is never bumped.
                 Dim ix As Integer = 0
                 For ix = 0 To dt1.Rows.Count - 1
+                    If String.Compare(CStr(dt1.Rows(ix).Item("SEGMENT") & ""), strSegmentName, True) <> 0 Then Continue For
                     Dim lngY As Integer = CInt(dt1.Rows(ix).Item("FIELDNUMBER"))
                     Select Case lngY
                         Case XFrm01.intFieldNumber

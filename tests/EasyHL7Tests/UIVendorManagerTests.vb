@@ -86,6 +86,7 @@ Public Class UIVendorManagerTests
                                        End Sub) _
                 .Then("frmAddEditField", Sub(f As UI.frmAddEditField)
                                              f.TextBox1.Text = "Test field"
+                                             f.TextBox2.Text = "3"
                                              f.BtnSave.PerformClick()
                                          End Sub) _
                 .Then("frmEditFields", Sub(f As UI.frmEditFields)
@@ -145,6 +146,9 @@ Public Class UIVendorManagerTests
         Assert.Contains("ZZT", oCheck.SegmentsList)
         Dim oData As New EHVendorDataClass("Default", "2.5", oVendor.VendorPath)
         Assert.Single(oData._HL7VendorDS.Tables("HL7_ELEMENTDEFINITIONS").Select("Segment = 'PID' AND Description = 'Test field'"))
+        ' The field placed at 3 moves the later PID fields only.
+        Assert.Single(oData._HL7VendorDS.Tables("HL7_ELEMENTDEFINITIONS").Select("Segment = 'PID' AND FieldNumber = 3 AND Description = 'Test field'"))
+        Assert.Single(oData._HL7VendorDS.Tables("HL7_ELEMENTDEFINITIONS").Select("Segment = 'MSH' AND FieldNumber = 3"))
         Assert.Equal("Note by test", oData._HL7VendorDS.Tables("HL7_SEGMENTDEFINITIONS").Select("Segment = 'ZZT'")(0)("Notes"))
         Assert.True(oCheck.OpenVendor("Copy", "2.5"), oCheck.LastError)
         Assert.Contains("ZZT", oCheck.SegmentsList)
