@@ -185,11 +185,13 @@ Friend Class frmEditSegments
                             If tmpForm.blnUpdated Then
                                 blnUpdated = True
                             End If
+                            tmpForm.Dispose()
                             Return
                         End If
                         If tmpForm.blnUpdated Then
                             blnUpdated = True
                         End If
+                        tmpForm.Dispose()
                         tmpForm = Nothing
 
                     Case "BTN_ANNOTATE"
@@ -230,6 +232,7 @@ Friend Class frmEditSegments
                             If tmpForm3.blnUpdated Then
                                 blnUpdated = True
                             End If
+                            tmpForm3.Dispose()
                             Return
                         End If
 
@@ -250,6 +253,7 @@ Friend Class frmEditSegments
                         End If
                         ' Repaint SEGMENT so its colour follows the new HASNOTES value.
                         DG1.InvalidateCell(DG1.Rows(e.RowIndex).Cells("SEGMENT"))
+                        tmpForm3.Dispose()
                         tmpForm3 = Nothing
 
                     Case "BTN_DELETE"
@@ -447,6 +451,7 @@ Friend Class frmEditSegments
                 tmpFORM.strProductName = strProductName
                 tmpFORM.MyAccess = MyAccess
                 If tmpFORM.ShowDialog(Me) = Windows.Forms.DialogResult.Cancel Then
+                    tmpFORM.Dispose()
                     Return
                 End If
 
@@ -511,6 +516,7 @@ Friend Class frmEditSegments
                         Exit For
                     End If
                 Next
+                tmpFORM.Dispose()
 
             End With
             MouseOff()
