@@ -554,8 +554,8 @@ Friend Class frmVendorProperties
             If RadioAllowUpdates.Checked = False Then
                 ShowReadOnly()
             End If
-            If txtBOM.Text <> "0x0B" Then txtBOM.Text = "0x0B"
-            If txtEOM.Text <> "0x1C,0x0D" Then txtEOM.Text = "0x1C,0x0D"
+            If txtBOM.Text <> "0x0B" Then txtBOM.Text = "0x0B" : EnableSave()
+            If txtEOM.Text <> "0x1C,0x0D" Then txtEOM.Text = "0x1C,0x0D" : EnableSave()
             If txtSegmentDelim.Text <> "0x0D" Then txtSegmentDelim.Text = "0x0D"
         Catch ex As Exception
 
