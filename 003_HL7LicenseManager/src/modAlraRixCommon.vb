@@ -72,7 +72,7 @@ Module modAlraRixCommon
             If intPos > 0 Then
                 Return Mid(strFilePathName, intPos + 1)
             Else
-                Return strFilePathName
+                Return ""
             End If
         Catch ex As Exception
             Return ""
@@ -176,7 +176,7 @@ Module modAlraRixCommon
     Public Function StringIsWellFormedIPAddress(strTCPIPAddress As String) As Boolean
         Try
             Dim strTemp As String = Numformat(strTCPIPAddress, ".", "")
-            If Len(strTemp) < 8 Then Return False
+            If Len(strTemp) < 7 Then Return False
             If strTemp <> strTCPIPAddress Then Return False
             Dim intX As Integer
             Dim oAddr() As String = Split(strTemp, ".")
@@ -185,6 +185,7 @@ Module modAlraRixCommon
             For intX = 0 To UBound(oAddr)
                 If Len(oAddr(intX)) = 0 Then Return False
                 Dim intTest As Integer = CInt(oAddr(intX)) 'shake it to see if raises an error
+                If intTest < 0 OrElse intTest > 255 Then Return False
             Next
             Return True
         Catch ex As Exception
@@ -495,6 +496,7 @@ Module modAlraRixCommon
         Try
             Dim lngtest As Long
             lngtest = CLng(strInteger)
+            If CDec(strInteger) <> lngtest OrElse lngtest > Integer.MaxValue OrElse lngtest < Integer.MinValue Then Return rtn
             rtn.Success = True
             Return rtn
         Catch ex As Exception
@@ -880,7 +882,7 @@ Module modAlraRixCommon
         results.StringOut = ""
         results.nErrorNumber = 0
         results.Success = True
-        If strText.Length = 0 Then Return results
+        If String.IsNullOrEmpty(strText) Then Return results
         Try
             Dim toEncodeAsBytes(strText.Length) As Byte
             results.StringIN = strText
