@@ -307,6 +307,7 @@ Friend Class frmAddEditField
                 Dim rpt As New clsVendorReports
                 If Not rpt.Initialize(strVendorName, strVendorVersion, strVendorPath) Then
                     MessageBox.Show(rpt.LastError, "Error Generating Report")
+                    Exit Sub
                 End If
                 strRpt = rpt.DataTypeReport(strDataType)
                 If rpt.IsError = True Then
@@ -449,6 +450,7 @@ Friend Class frmAddEditField
                 If Not rpt.Initialize(strVendorName, strVendorVersion, strVendorPath) Then
                     MouseOff()
                     MessageBox.Show(rpt.LastError, "Error Generating Report")
+                    Exit Sub
                 End If
                 strRpt = rpt.DataTypeReport(tmpDataType)
                 If rpt.IsError = True Then
@@ -707,6 +709,7 @@ Friend Class frmAddEditField
                 Dim rpt As New clsVendorReports
                 If Not rpt.Initialize(strVendorName, strVendorVersion, strVendorPath) Then
                     MessageBox.Show(rpt.LastError, "Error Generating Report")
+                    Exit Sub
                 End If
                 ' A missing or non-numeric table id becomes 0, which means no table.
                 intTable = CommonFunctions.ToInteger(strTableID, 0)
