@@ -129,8 +129,8 @@ Friend Class UPMXmlClass
     End Function
 
     ''' <summary>
-    ''' With overwrite on, an existing file is deleted before saving, so a failed save leaves no
-    ''' file.
+    ''' With overwrite on, an existing file is replaced only after the document has been saved
+    ''' beside it, so a failed save leaves the old file.
     ''' </summary>
     Public Function Save(ByVal strFileName As String, Optional ByVal blnOverWriteIfExists As Boolean = True) As Boolean
         Try
@@ -138,7 +138,13 @@ Friend Class UPMXmlClass
             Dim FileExists As Boolean = IO.File.Exists(strFileName)
             With _Document
                 If blnOverWriteIfExists Then
-                    If IO.File.Exists(strFileName) Then IO.File.Delete(strFileName)
+                    If IO.File.Exists(strFileName) Then
+                        Dim strTempFile As String = strFileName & "." & Guid.NewGuid().ToString("N") & ".tmp"
+                        .Save(strTempFile)
+                        IO.File.Delete(strFileName)
+                        IO.File.Move(strTempFile, strFileName)
+                        Return True
+                    End If
                 ElseIf FileExists Then
                     SetError("File already exists!")
                     Return False
@@ -198,9 +204,8 @@ Friend Class UPMXmlClass
     End Function
 
     ''' <summary>
-    ''' strXML must be a single well-formed element. Its first child is imported because nodes
-    ''' cannot move between documents. A leading declaration or comment would be imported instead
-    ''' and fail to append.
+    ''' strXML must be a single well-formed element. Its root element is imported because nodes
+    ''' cannot move between documents; a leading declaration or comment is dropped.
     ''' </summary>
     Public Function XMLAddNode(ByVal ixmlParent As Xml.XmlElement, ByVal strXML As String) As Xml.XmlElement
         Try
@@ -209,7 +214,7 @@ Friend Class UPMXmlClass
             Dim doc As New XmlDocument()
             doc.XmlResolver = Nothing
             doc.LoadXml(strXML)
-            node = _Document.ImportNode(doc.FirstChild, True)
+            node = _Document.ImportNode(doc.DocumentElement, True)
             doc = Nothing
             Return ixmlParent.AppendChild(node)
         Catch ex As Exception
