@@ -240,7 +240,7 @@ Public Class LicenseManagerTests
         Return ServerTable("ACCOUNTS").Select("CustomerID = '" & strCustomerID & "'")(0)
     End Function
 
-    ' An activation request as 003.md 4.1 makes test requests: Base64 of an ACTIVATION element whose
+    ' An activation request in the form the program reads: Base64 of an ACTIVATION element whose
     ' first child holds the request encrypted with the GUID attribute.
     Private Shared Function RequestText() As String
         Dim strGUID As String = Guid.NewGuid().ToString().ToUpperInvariant()
