@@ -301,7 +301,7 @@ Friend Class frmAddEditField
         Dim strRpt As String = ""
         Try
 
-            strDataType = CStr(TextBox3.Text)
+            strDataType = TextBox3.Text
 
             If RadioReadOnly.Checked = True Then
                 Dim rpt As New clsVendorReports
@@ -703,7 +703,7 @@ Friend Class frmAddEditField
             Dim strData As String = ""
             Dim intTable As Integer = 0
 
-            strTableID = CStr(TextBox4.Text)
+            strTableID = TextBox4.Text
 
             If RadioReadOnly.Checked = True Then
                 Dim rpt As New clsVendorReports

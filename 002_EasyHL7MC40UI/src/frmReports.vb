@@ -994,7 +994,7 @@ Friend Class frmReports
         Try
             With SPC1
                 .Top = CInt(Me.mainMenu.Height) + 1
-                .Left = CInt(0)
+                .Left = 0
                 .Width = Me.ClientSize.Width
                 .Height = Me.ClientSize.Height - .Top
             End With
