@@ -63,14 +63,7 @@ Friend Class frmAddEditTable
                 RadioAllowUpdates.Enabled = MyAccess.AllowEditFull
                 'this is an update - load existing details
                 TextBox1.Text = intDefaultTableID.ToString
-                TextBox2.Text = strTableName
-                ' The match is case-insensitive, and any owner other than "USER" maps to index 1
-                ' ("HL7").
-                If strTableOwner.ToUpper = "USER" Then
-                    ComboBox1.SelectedIndex = 0
-                Else
-                    ComboBox1.SelectedIndex = 1
-                End If
+                ShowTableNameAndOwner()
             End If
             ' Filling TextBox1, TextBox2 and ComboBox1 above fires their change handlers, which
             ' enable both buttons. They are reset here so the window opens with nothing to save.
@@ -411,6 +404,17 @@ Friend Class frmAddEditTable
         End Try
     End Sub
 
+    Private Sub ShowTableNameAndOwner()
+        TextBox2.Text = strTableName
+        ' The match is case-insensitive, and any owner other than "USER" maps to index 1
+        ' ("HL7").
+        If strTableOwner.ToUpper = "USER" Then
+            ComboBox1.SelectedIndex = 0
+        Else
+            ComboBox1.SelectedIndex = 1
+        End If
+    End Sub
+
     ''' <summary>
     ''' Changes are discarded by reloading the table from the vendor with the same steps as form
     ''' load.
@@ -421,12 +425,7 @@ Friend Class frmAddEditTable
                 TextBox2.Text = ""
                 ComboBox1.SelectedIndex = 0
             Else
-                TextBox2.Text = strTableName
-                If strTableOwner.ToUpper = "USER" Then
-                    ComboBox1.SelectedIndex = 0
-                Else
-                    ComboBox1.SelectedIndex = 1
-                End If
+                ShowTableNameAndOwner()
             End If
             BtnSave.Enabled = False
             btnLoseChanges.Enabled = False
