@@ -1419,7 +1419,8 @@ Public Class EasyHL7Message
                     If InStr(1, strLocal, Me.oVendors.BOM, CompareMethod.Binary) > 0 Then strLocal = Replace(strLocal, Me.oVendors.BOM, "", 1, , CompareMethod.Binary)
                     ' The EOM is looked for only in about the last ten characters, so an EOM-like
                     ' sequence earlier in the body is left in place.
-                    If InStr(Math.Max(1, Len(strLocal) - 10), strLocal, Me.oVendors.EOM, CompareMethod.Binary) > 0 Then strLocal = Left$(strLocal, Math.Max(1, Len(strLocal) - 10) - 1) & Replace(strLocal, Me.oVendors.EOM, "", Math.Max(1, Len(strLocal) - 10), 1, CompareMethod.Binary)
+                    Dim nEOMStart As Integer = Math.Max(1, Len(strLocal) - 10)
+                    If InStr(nEOMStart, strLocal, Me.oVendors.EOM, CompareMethod.Binary) > 0 Then strLocal = Left$(strLocal, nEOMStart - 1) & Replace(strLocal, Me.oVendors.EOM, "", nEOMStart, 1, CompareMethod.Binary)
 
                     'write the message as an array of bytes
                     writer1.Write(Encoding.Default.GetBytes(strLocal))
@@ -1450,7 +1451,8 @@ Public Class EasyHL7Message
                 If Not Me.SaveBOM_EOM Then
                     'Remove BOM and EOM if present
                     If InStr(1, strLocal, Me.oVendors.BOM, CompareMethod.Binary) > 0 Then strLocal = Replace(strLocal, Me.oVendors.BOM, "", 1, , CompareMethod.Binary)
-                    If InStr(Math.Max(1, Len(strLocal) - 10), strLocal, Me.oVendors.EOM, CompareMethod.Binary) > 0 Then strLocal = Left$(strLocal, Math.Max(1, Len(strLocal) - 10) - 1) & Replace(strLocal, Me.oVendors.EOM, "", Math.Max(1, Len(strLocal) - 10), 1, CompareMethod.Binary)
+                    Dim nEOMStart As Integer = Math.Max(1, Len(strLocal) - 10)
+                    If InStr(nEOMStart, strLocal, Me.oVendors.EOM, CompareMethod.Binary) > 0 Then strLocal = Left$(strLocal, nEOMStart - 1) & Replace(strLocal, Me.oVendors.EOM, "", nEOMStart, 1, CompareMethod.Binary)
 
                     'write the message as an array of bytes
                     writer1.Write(Encoding.Default.GetBytes(strLocal))
