@@ -178,6 +178,8 @@ Friend Class FormScript
         nTopTicks = If(f Is oLastTop, nTopTicks + 1, 0)
         oLastTop = f
         If Not (f Is Form.ActiveForm AndAlso nTopTicks >= 1) AndAlso nTopTicks < 15 Then Return
+        ' A form that shows the wait cursor is still at work (a tick can come from its own DoEvents).
+        If f.Cursor Is Cursors.WaitCursor AndAlso DateTime.Now <= dtEnd Then Return
         If Failed OrElse DateTime.Now > dtEnd Then
             If Not Failed Then Log.Add("stalled on " & strName & " " & MessageText(f))
             Failed = True
