@@ -252,12 +252,12 @@ Public Class EasyHL7LogFile
                 End While
 
                 ' Anything not written, for example after a failed open, is discarded by
-                ' ClearLogQueue.
+                ' ClearLogQueue, and the error set for it makes the flush return False.
                 ClearFSObjects()
                 ClearLogQueue()
                 Me.LogQueue = New System.Collections.Concurrent.ConcurrentQueue(Of LogEntry)
             End With
-            Return True
+            Return LastException.ExceptionMessage.Length = 0
         Catch Ex As Exception
             ClearFSObjects()
             SetException(Ex.Message, "FlushLogQueueToDisk()", 1004438)

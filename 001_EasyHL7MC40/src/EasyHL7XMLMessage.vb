@@ -406,6 +406,8 @@ Public Class EasyHL7XMLMessage
                     mVendorID = .VendorID
                 End If
                 mFD = .FieldSeparator
+                ' The message encoders, which HL7XMLToString writes as MSH-2, are the vendor's too.
+                MyEncoders.SetValues(.EncodingChars, .FieldSeparator)
                 Dim sEnc As String = .EncodingChars
                 mCD = oVB.Left(sEnc, 1)
                 mRPT = oVB.Mid(sEnc, 2, 1)
@@ -505,6 +507,8 @@ Public Class EasyHL7XMLMessage
                     mVendorID = .VendorID
                 End If
                 mFD = .FieldSeparator
+                ' The message encoders, which HL7XMLToString writes as MSH-2, are the vendor's too.
+                MyEncoders.SetValues(.EncodingChars, .FieldSeparator)
                 Dim sEnc As String = .EncodingChars
                 mCD = oVB.Left(sEnc, 1)
                 mRPT = oVB.Mid(sEnc, 2, 1)
@@ -2230,10 +2234,15 @@ Public Class EasyHL7XMLMessage
                 oFields = oField.ChildNodes
                 oComponent = .GetChildNode(oFields, "COMPONENT" & lngComponent)
 
-                ' A missing component is appended after the existing children, so its output
-                ' position follows child order rather than its number. COMPONENTS then becomes the
-                ' child count.
+                ' A missing component is appended after the existing children, with any missing
+                ' ones before it added empty first, so its position matches its number. COMPONENTS
+                ' then becomes the child count.
                 If oComponent Is Nothing Then
+                    For l = oFields.Count + 1 To lngComponent - 1
+                        oElement = .XMLAddNode(oField, "<COMPONENT" & l & "></COMPONENT" & l & ">")
+                        .SetAttribute(oElement, "DATATYPE", "ST")
+                        .SetAttribute(oElement, "DESCRIPTION", "Unknown")
+                    Next
                     Dim sCom As String = "<COMPONENT" & lngComponent & "></COMPONENT" & lngComponent & ">"
                     oComponent = .XMLAddNode(oField, sCom)
                     .SetAttribute(oComponent, "DATATYPE", "ST")
@@ -3372,8 +3381,8 @@ Public Class EasyHL7XMLMessage
                 strMessageBuff = ""
                 strSegName = .GetAttributeValue(oSegment, "NAME", "")
                 If strSegName = "MSH" Then
-                    'Add in MSH - 2
-                    strMessageBuff = strMessageBuff & ("MSH" & mFD & oVendors.EncodingChars)
+                    'Add in MSH - 2, from the message encoders as in HL7XMLToString
+                    strMessageBuff = strMessageBuff & ("MSH" & mFD & oVB.IIF(Len(MyEncoders.EncodingChars) > 0, MyEncoders.EncodingChars, oVendors.EncodingChars))
                 Else
                     strMessageBuff = strMessageBuff & (oVB.Ucase(strSegName))
                 End If

@@ -71,6 +71,25 @@ Public Class LogFileTests
     End Sub
 
     <Fact>
+    Public Sub StopReportsAnEntryItCouldNotWrite()
+        Dim oLog As EasyHL7LogFile = OpenDefaultVendor().NewLogFile()
+        Dim strFolder As String = NewFolder("log")
+        oLog.LogFolder = strFolder
+        Dim oFailed As New System.Threading.ManualResetEvent(False)
+        ' the worker stays in this handler until StopLogging has cancelled it, so the entry is left to the last flush
+        AddHandler oLog.WriteLogError, Sub(oEntry As EasyHL7LogFile.LogEntry, strMessage As String, nCount As Integer)
+                                           oFailed.Set()
+                                           System.Threading.Thread.Sleep(300)
+                                       End Sub
+        Assert.True(oLog.StartLogging(), oLog.LastError)
+        Assert.True(oLog.AddLogEntry(New EasyHL7LogFile.LogEntry With {.LogItem = "lost", .sFileName = strFolder & "\missing\x.log"}))
+        Assert.True(oFailed.WaitOne(10000))
+        Assert.False(oLog.StopLogging())
+        Assert.NotEqual("", oLog.LastError)
+        Assert.False(oLog.IsRunning)
+    End Sub
+
+    <Fact>
     Public Sub WritesDirectlyAndTestsItsSettingsAfterAStop()
         Dim oLog As EasyHL7LogFile = OpenDefaultVendor().NewLogFile()
         Dim strFolder As String = NewFolder("log")

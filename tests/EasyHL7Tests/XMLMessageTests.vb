@@ -52,6 +52,30 @@ Public Class XMLMessageTests
     End Sub
 
     <Fact>
+    Public Sub CreatesAMessageInTheVendorEncodingAfterAnImport()
+        Dim oMsg As EasyHL7XMLMessage = OpenDefaultVendor("2.5").NewHL7XMLMessage()
+        Assert.NotNull(oMsg.CreateMessage())
+        Assert.True(oMsg.IsVendorEncoded)
+        Assert.True(oMsg.CreateFromHL7(ADT_A01.Replace("^", "#")), oMsg.LastError)
+        Assert.False(oMsg.IsVendorEncoded)
+        Assert.StartsWith("MSH|#~\&|SENDAPP", oMsg.SegmentHL7(oMsg.GetSegment("MSH")))
+        Assert.NotNull(oMsg.CreateMessage())
+        Assert.True(oMsg.IsVendorEncoded)
+        Assert.StartsWith("MSH|^~\&|", oMsg.HL7)
+        Dim strXML As String = oMsg.HL7XML
+        Assert.True(oMsg.CreateFromHL7(ADT_A01.Replace("^", "#")), oMsg.LastError)
+        Assert.True(oMsg.CreateFromXML(strXML), oMsg.LastError)
+        Assert.StartsWith("MSH|^~\&|", oMsg.HL7)
+
+        ' a component past the field's last one keeps its number, and the ones between stay empty
+        Dim oZZ1 As XmlElement = oMsg.AddSegment("ZZ1")
+        Assert.True(oMsg.SetFieldValue("a", oZZ1, 1), oMsg.LastError)
+        Assert.True(oMsg.SetFieldValue("c", oZZ1, 1, 3), oMsg.LastError)
+        Assert.Equal("c", oMsg.GetFieldValue(oZZ1, 1, 3))
+        Assert.EndsWith(vbCr & "ZZ1|a^^c" & vbCr, oMsg.HL7)
+    End Sub
+
+    <Fact>
     Public Sub PlacesSegmentsBetweenOthers()
         Dim strORU As String = "MSH|^~\&|LAB|HOSP|EHR|HOSP|20240101120000||ORU^R01|MSG2|P|2.5" & vbCr &
             "PID|1||12345^^^HOSP^MR||DOE^JOHN" & vbCr & "PV1|1|I" & vbCr & "OBR|1|||CBC" & vbCr &
