@@ -41,9 +41,7 @@ Public Class LogFileTests
                                            oBlocked.Set()
                                            System.Threading.Thread.Sleep(10000)
                                        End Sub
-        Assert.True(oLog.StartLogging(), oLog.LastError)
-        Assert.True(oLog.AddLogEntry(New EasyHL7LogFile.LogEntry With {.LogItem = "lost", .sFileName = strFolder & "\missing\x.log"}))
-        Assert.True(oBlocked.WaitOne(10000))
+        StartWithAFailedEntry(oLog, strFolder, oBlocked)
         Assert.True(oLog.AddLogItem("after"))
         Assert.True(oLog.StopLogging(), oLog.LastError)
         Assert.False(oLog.IsRunning)
@@ -57,9 +55,7 @@ Public Class LogFileTests
         oLog.LogFolder = strFolder
         Dim oFailed As New System.Threading.ManualResetEvent(False)
         AddHandler oLog.WriteLogError, Sub(oEntry As EasyHL7LogFile.LogEntry, strMessage As String, nCount As Integer) oFailed.Set()
-        Assert.True(oLog.StartLogging(), oLog.LastError)
-        Assert.True(oLog.AddLogEntry(New EasyHL7LogFile.LogEntry With {.LogItem = "lost", .sFileName = strFolder & "\missing\x.log"}))
-        Assert.True(oFailed.WaitOne(10000))
+        StartWithAFailedEntry(oLog, strFolder, oFailed)
         Assert.True(oLog.AddLogItem("after"))
         Dim strFile As String = Path.Combine(strFolder, "LogFile.log")
         Dim dtUntil As Date = Now.AddSeconds(10)
@@ -81,12 +77,17 @@ Public Class LogFileTests
                                            oFailed.Set()
                                            System.Threading.Thread.Sleep(300)
                                        End Sub
-        Assert.True(oLog.StartLogging(), oLog.LastError)
-        Assert.True(oLog.AddLogEntry(New EasyHL7LogFile.LogEntry With {.LogItem = "lost", .sFileName = strFolder & "\missing\x.log"}))
-        Assert.True(oFailed.WaitOne(10000))
+        StartWithAFailedEntry(oLog, strFolder, oFailed)
         Assert.False(oLog.StopLogging())
         Assert.NotEqual("", oLog.LastError)
         Assert.False(oLog.IsRunning)
+    End Sub
+
+    ' Starts the logger, queues an entry for a missing folder and waits until its failed write is signalled.
+    Private Shared Sub StartWithAFailedEntry(oLog As EasyHL7LogFile, strFolder As String, oSignal As System.Threading.ManualResetEvent)
+        Assert.True(oLog.StartLogging(), oLog.LastError)
+        Assert.True(oLog.AddLogEntry(New EasyHL7LogFile.LogEntry With {.LogItem = "lost", .sFileName = strFolder & "\missing\x.log"}))
+        Assert.True(oSignal.WaitOne(10000))
     End Sub
 
     <Fact>
